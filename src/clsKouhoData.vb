@@ -1,4 +1,21 @@
+Public Enum enumKouhoType
+    K_TYPE_TABLE = 1
+    K_TYPE_STORED = 2
+    K_TYPE_COLUMN = 3
+    K_TYPE_FUNCTION = 4
+    K_TYPE_COMMAND = 8
+    K_TYPE_SYSTEM = 9
+End Enum
+
 Public Class clsKouhoData
+    Public Enum enumDataType
+        eNVarChar = 0
+        eVarChar = 1
+        eChar = 2
+        [eNum] = 3
+        eDate = 4
+    End Enum
+
     Public Type As Integer = 0
     Public Dousa As Integer = 0
     Public Key As String = ""

@@ -314,14 +314,14 @@ Public Class clsNewTitleKanri
     End Function
 
     ''' <summary>
-    ''' Without a backslash, LastIndexOf gives -1, so the whole string is returned.
+    ''' Without a backslash or slash, LastIndexOfAny gives -1, so the whole string is returned.
     ''' </summary>
     Public Function ExtractFileName(ByRef i_strPath As String) As String
         'ファイル名のみ取得する
         Dim strFileName As String
 
-        '最後の"\"以降を取得する
-        strFileName = i_strPath.Substring(i_strPath.LastIndexOf("\") + 1)
+        '最後の"\"か"/"以降を取得する
+        strFileName = i_strPath.Substring(i_strPath.LastIndexOfAny("\/".ToCharArray) + 1)
         Return strFileName
     End Function
 
