@@ -1,0 +1,180 @@
+''' <summary>
+''' Stand-in (stubs/): a command run by SQLite. What it does beyond handing the SQL on as it is:
+''' - COMMENT ON TABLE|COLUMN and CREATE [OR REPLACE] PROCEDURE|FUNCTION|PACKAGE [BODY] are kept
+'''   in the database file (StubCatalog); nothing is compiled.
+''' - A BEGIN ... END; block runs its statements in order (no variables, IF, loops or exception
+'''   handlers); DBMS_OUTPUT.PUT_LINE(expr) evaluates expr and keeps the line for
+'''   DBMS_OUTPUT.GET_LINE (CommandType.StoredProcedure with the out parameters line and status).
+''' - Oracle's "a = b(+)" outer join becomes a LEFT JOIN, SYSDATE the local time; LENGTHB and
+'''   TO_DATE are SQLite functions of StubCatalog.
+''' </summary>
+Public Class StubCommand
+    Inherits DbCommand
+
+    Private m_objCmd As New SqliteCommand
+    Private m_objConn As StubConnection = Nothing
+    Private m_objTran As StubTransaction = Nothing
+
+    Public Overrides Property CommandText As String = ""
+    Public Overrides Property CommandTimeout As Integer = 30
+    Public Overrides Property CommandType As CommandType = CommandType.Text
+    Public Overrides Property UpdatedRowSource As UpdateRowSource
+    Public Overrides Property DesignTimeVisible As Boolean
+
+    Protected Overrides Property DbConnection As DbConnection
+        Get
+            Return m_objConn
+        End Get
+        Set(value As DbConnection)
+            m_objConn = value
+        End Set
+    End Property
+
+    Protected Overrides Property DbTransaction As DbTransaction
+        Get
+            Return m_objTran
+        End Get
+        Set(value As DbTransaction)
+            m_objTran = value
+        End Set
+    End Property
+
+    Protected Overrides ReadOnly Property DbParameterCollection As DbParameterCollection
+        Get
+            Return m_objCmd.Parameters
+        End Get
+    End Property
+
+    Protected Overrides Function CreateDbParameter() As DbParameter
+        Return New SqliteParameter
+    End Function
+
+    Public Overrides Sub Cancel()
+    End Sub
+
+    Public Overrides Sub Prepare()
+    End Sub
+
+    Public Overrides Function ExecuteScalar() As Object
+        Using objReader As DbDataReader = ExecuteDbDataReader(CommandBehavior.Default)
+            Return If(objReader.Read, objReader(0), Nothing)
+        End Using
+    End Function
+
+    Public Overrides Function ExecuteNonQuery() As Integer
+        If CommandType = CommandType.StoredProcedure Then
+            Return CallProcedure()
+        End If
+        Dim strSQL As String = StripEnd(CommandText)
+        If StubCatalog.KeepComment(m_objConn, strSQL) OrElse StubCatalog.KeepProgram(m_objConn, strSQL) Then
+            Return 0
+        End If
+        Dim objBlock As Match = Regex.Match(strSQL, "^\s*(?:DECLARE\b.*?)?\bBEGIN\b(.*)\bEND\b\s*[\w$#]*\s*;?$", RegexOptions.IgnoreCase Or RegexOptions.Singleline)
+        If objBlock.Success Then
+            RunBlock(objBlock.Groups(1).Value)
+            Return -1
+        End If
+        Return Inner(strSQL).ExecuteNonQuery()
+    End Function
+
+    Protected Overrides Function ExecuteDbDataReader(behavior As CommandBehavior) As DbDataReader
+        Return Inner(StripEnd(CommandText)).ExecuteReader(behavior)
+    End Function
+
+    ''' <summary>
+    ''' The SQLite command for one statement, in this command's connection, with its parameters.
+    ''' </summary>
+    Private Function Inner(ByVal i_strSQL As String) As SqliteCommand
+        m_objCmd.Connection = m_objConn.Inner
+        m_objCmd.Transaction = If(m_objTran Is Nothing, Nothing, m_objTran.Inner)
+        m_objCmd.CommandText = Translate(i_strSQL)
+        Return m_objCmd
+    End Function
+
+    ''' <summary>
+    ''' Drops a closing "/" line and the closing ";" that SQL*Plus-style text carries.
+    ''' </summary>
+    Private Shared Function StripEnd(ByVal i_strSQL As String) As String
+        Dim strSQL As String = Regex.Replace(i_strSQL, "[\s/]+$", "")
+        If Not Regex.IsMatch(strSQL, "\bEND\b\s*[\w$#]*\s*;$", RegexOptions.IgnoreCase) Then
+            strSQL = strSQL.TrimEnd(";"c)
+        End If
+        Return strSQL
+    End Function
+
+    ''' <summary>
+    ''' Oracle SQL that SQLite lacks, outside quoted text.
+    ''' </summary>
+    Private Shared Function Translate(ByVal i_strSQL As String) As String
+        Dim aryPart() As String = Regex.Split(i_strSQL, "('(?:[^']|'')*')")
+        For i As Integer = 0 To aryPart.Length - 1 Step 2
+            aryPart(i) = Regex.Replace(aryPart(i), "\bSYSDATE\b", "datetime('now', 'localtime')", RegexOptions.IgnoreCase)
+        Next
+        Dim strSQL As String = String.Join("", aryPart)
+        If strSQL.Contains("(+)") Then strSQL = OuterJoin(strSQL)
+        Return strSQL
+    End Function
+
+    ''' <summary>
+    ''' "FROM a, b, (...) C WHERE ... AND x = C.y(+)" becomes "FROM a, b LEFT JOIN (...) C ON x = C.y WHERE ...".
+    ''' </summary>
+    Private Shared Function OuterJoin(ByVal i_strSQL As String) As String
+        Dim reCond As New Regex("\s+(where|and)\s+([\w.]+)\s*=\s*(\w+)\.(\w+)\s*\(\+\)", RegexOptions.IgnoreCase)
+        Dim htOn As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
+        For Each m As Match In reCond.Matches(i_strSQL)
+            Dim strOn As String = m.Groups(2).Value & " = " & m.Groups(3).Value & "." & m.Groups(4).Value
+            htOn(m.Groups(3).Value) = If(htOn.ContainsKey(m.Groups(3).Value), htOn(m.Groups(3).Value) & " AND ", "") & strOn
+        Next
+        Dim strSQL As String = reCond.Replace(i_strSQL, Function(m) If(m.Groups(1).Value.ToLower = "where", " where 1 = 1", ""))
+        For Each strAlias As String In htOn.Keys
+            Dim reItem As New Regex(",(\s*(?:\((?>[^()]+|\((?<d>)|\)(?<-d>))*(?(d)(?!))\)|[\w.]+)\s+" & strAlias & ")\b", RegexOptions.IgnoreCase)
+            strSQL = reItem.Replace(strSQL, " LEFT JOIN$1 ON " & htOn(strAlias), 1)
+        Next
+        Return strSQL
+    End Function
+
+    ''' <summary>
+    ''' Runs the statements of a block body in order, in this command's transaction.
+    ''' </summary>
+    Private Sub RunBlock(ByVal i_strBody As String)
+        Dim strBody As String = Regex.Split(i_strBody, "\bEXCEPTION\b", RegexOptions.IgnoreCase)(0)
+        For Each strStatement As String In SplitStatements(strBody)
+            Dim objPut As Match = Regex.Match(strStatement, "^DBMS_OUTPUT\.PUT_LINE\s*\((.*)\)$", RegexOptions.IgnoreCase Or RegexOptions.Singleline)
+            If objPut.Success Then
+                Dim objValue As Object = Inner("SELECT " & objPut.Groups(1).Value).ExecuteScalar
+                m_objConn.OutputLines.Enqueue(Convert.ToString(objValue))
+            ElseIf Regex.IsMatch(strStatement, "^(NULL|DBMS_OUTPUT\.ENABLE\b.*)$", RegexOptions.IgnoreCase) Then
+            Else
+                Inner(strStatement).ExecuteNonQuery()
+            End If
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' The statements of a body, split at each ";" outside quoted text.
+    ''' </summary>
+    Private Shared Function SplitStatements(ByVal i_strBody As String) As List(Of String)
+        Dim aryRet As New List(Of String)
+        For Each objMatch As Match In Regex.Matches(i_strBody, "(?:'(?:[^']|'')*'|[^;'])+")
+            If objMatch.Value.Trim <> "" Then aryRet.Add(objMatch.Value.Trim)
+        Next
+        Return aryRet
+    End Function
+
+    ''' <summary>
+    ''' DBMS_OUTPUT.GET_LINE: the next kept line in "line" with status 0, or status 1 when none.
+    ''' </summary>
+    Private Function CallProcedure() As Integer
+        If CommandText.Trim.ToUpper = "DBMS_OUTPUT.GET_LINE" Then
+            If m_objConn.OutputLines.Count > 0 Then
+                m_objCmd.Parameters("line").Value = m_objConn.OutputLines.Dequeue
+                m_objCmd.Parameters("status").Value = 0
+            Else
+                m_objCmd.Parameters("line").Value = DBNull.Value
+                m_objCmd.Parameters("status").Value = 1
+            End If
+            Return -1
+        End If
+        Throw New NotSupportedException("スタンドイン: ストアド " & CommandText & " は実行できません")
+    End Function
+End Class
