@@ -626,7 +626,7 @@ Public Class frmMain
 
     Private Sub rtMain_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles rtMain.KeyDown
         If EditableFlg Then
-            Dim KeyValue As Integer = e.KeyValue
+            Dim KeyValue As Integer = e.KeyCode
             Select Case KeyValue
                 Case 9
                     If rtMain.SelectionLength <> 0 Then

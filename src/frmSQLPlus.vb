@@ -289,7 +289,7 @@ Public Class frmSQLPlus
     End Sub
 
     Private Sub frmSQLPlus_KeyDown(sender As Object, e As KeyEventArgs) Handles Me.KeyDown
-        Dim KeyCode As Integer = e.KeyValue
+        Dim KeyCode As Integer = e.KeyCode
         Select Case KeyCode
             Case Keys.L
                 ' Ctrl+L returns to the main form. KeyPreview lets the form see keys pressed in
