@@ -27,7 +27,7 @@ Public Class clsSQLLoader
 	''' <remarks></remarks>
 	Public Sub CheckFileName(ByRef i_strFileName As String)
 		m_Filename = i_strFileName
-		Dim arrs() As String = System.IO.Path.GetFileName(i_strFileName).Split("@")
+		Dim arrs() As String = System.IO.Path.GetFileNameWithoutExtension(i_strFileName).Split("@")
 		Dim pint As Integer = 0
 		For Each wStr As String In arrs
 			If wStr <> "" Then

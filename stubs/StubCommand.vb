@@ -12,6 +12,8 @@ Public Class StubCommand
     Inherits DbCommand
 
     Private m_objCmd As New SqliteCommand
+    ' SQLite's parameters take no output direction, so the command keeps plain ADO.NET ones.
+    Private m_objParams As DbParameterCollection = New SqlClient.SqlCommand().Parameters
     Private m_objConn As StubConnection = Nothing
     Private m_objTran As StubTransaction = Nothing
 
@@ -41,12 +43,12 @@ Public Class StubCommand
 
     Protected Overrides ReadOnly Property DbParameterCollection As DbParameterCollection
         Get
-            Return m_objCmd.Parameters
+            Return m_objParams
         End Get
     End Property
 
     Protected Overrides Function CreateDbParameter() As DbParameter
-        Return New SqliteParameter
+        Return New SqlClient.SqlParameter
     End Function
 
     Public Overrides Sub Cancel()
@@ -88,6 +90,12 @@ Public Class StubCommand
         m_objCmd.Connection = m_objConn.Inner
         m_objCmd.Transaction = If(m_objTran Is Nothing, Nothing, m_objTran.Inner)
         m_objCmd.CommandText = Translate(i_strSQL)
+        m_objCmd.Parameters.Clear()
+        For Each objParam As DbParameter In m_objParams
+            ' ":type" in the SQL takes the parameter named "TYPE"
+            Dim objName As Match = Regex.Match(m_objCmd.CommandText, "[:@$]" & Regex.Escape(objParam.ParameterName.TrimStart(":"c, "@"c, "$"c)) & "\b", RegexOptions.IgnoreCase)
+            If objName.Success Then m_objCmd.Parameters.Add(New SqliteParameter(objName.Value, If(objParam.Value, DBNull.Value)))
+        Next
         Return m_objCmd
     End Function
 
@@ -167,11 +175,11 @@ Public Class StubCommand
     Private Function CallProcedure() As Integer
         If CommandText.Trim.ToUpper = "DBMS_OUTPUT.GET_LINE" Then
             If m_objConn.OutputLines.Count > 0 Then
-                m_objCmd.Parameters("line").Value = m_objConn.OutputLines.Dequeue
-                m_objCmd.Parameters("status").Value = 0
+                m_objParams("line").Value = m_objConn.OutputLines.Dequeue
+                m_objParams("status").Value = 0
             Else
-                m_objCmd.Parameters("line").Value = DBNull.Value
-                m_objCmd.Parameters("status").Value = 1
+                m_objParams("line").Value = DBNull.Value
+                m_objParams("status").Value = 1
             End If
             Return -1
         End If

@@ -73,12 +73,12 @@ Public Class SettingsTest
     <Fact>
     Public Sub UploaderSettingsComeFromTheFileNameAndAreSavedAndLoaded()
         Dim objLoader As New clsSQLLoader
-        objLoader.CheckFileName("/data/emp@tab@y@deladd@n.csv")
+        objLoader.CheckFileName("/data/emp@tab@y@deladd@y.csv")
         Assert.Equal("EMP", objLoader.m_TableName)
         Assert.Equal(vbTab, objLoader.m_Kugiri)
         Assert.True(objLoader.m_HeaderFlg)
         Assert.Equal(2, objLoader.m_Mode)
-        Assert.False(objLoader.m_OutSQL)
+        Assert.True(objLoader.m_OutSQL)
         Assert.Equal("TAB", objLoader.GetKugiri)
 
         objLoader.m_ColumnList.AddRange(New String() {"EMPNO", "ENAME"})
