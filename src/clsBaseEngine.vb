@@ -396,6 +396,50 @@ Public Class clsBaseEngine
         End Try
     End Sub
 
+    Protected Overridable Function getParameterSQL() As String
+        getParameterSQL = ""
+    End Function
+    'ストアドのパラメーターを取得
+    Public Overridable Sub getParameter(ByRef i_objMethod As clsSPMethod)
+        Dim drTable As DbDataReader = Nothing
+        Try
+            Dim objParam As clsSPParam
+
+            SqlCmd = NowDB.createDBCommand(getParameterSQL(), Conn)
+            Dim objName As DbParameter = SqlCmd.CreateParameter
+            objName.DbType = DbType.String
+            objName.ParameterName = "NAME"
+            objName.Value = i_objMethod.Name
+            SqlCmd.Parameters.Add(objName)
+            Dim objPackage As DbParameter = SqlCmd.CreateParameter
+            objPackage.DbType = DbType.String
+            objPackage.ParameterName = "PACKAGE"
+            objPackage.Value = i_objMethod.ShikibetsuName
+            SqlCmd.Parameters.Add(objPackage)
+            drTable = SqlCmd.ExecuteReader()
+
+            i_objMethod.ParamList = New List(Of clsSPParam)
+            Do Until drTable.Read() = False
+                objParam = New clsSPParam
+                objParam.Name = NowDB.ConvertValue(drTable("ARGUMENT_NAME").ToString())
+                ' Type is the ParameterDirection: 1 in, 2 out, 3 in out
+                Select Case NowDB.ConvertValue(drTable("IN_OUT").ToString())
+                    Case "OUT"
+                        objParam.Type = ParameterDirection.Output
+                    Case "IN/OUT"
+                        objParam.Type = ParameterDirection.InputOutput
+                End Select
+                i_objMethod.ParamList.Add(objParam)
+            Loop
+        Catch exp As Exception
+            Throw exp
+        Finally
+            If drTable IsNot Nothing Then drTable.Close()
+            drTable = Nothing
+            SqlCmd = Nothing
+        End Try
+    End Sub
+
     '固有汎用命令の内容を取得
     Public Overridable Sub getMeireiS(ByRef i_slMeireiS As SortedList)
         i_slMeireiS.Clear()

@@ -2417,4 +2417,12 @@ Public Class clsKouhoKanri
         Return ColumnList
     End Function
 
+    Public Function GetStoredList() As SortedList
+        Return StoredList
+    End Function
+
+    Public Function GetMethodList() As SortedList
+        Return MethodList
+    End Function
+
 End Class

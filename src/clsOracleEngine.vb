@@ -274,6 +274,25 @@ Public Class clsOracleEngine
         Return strSQLData
     End Function
 
+    ''' <summary>
+    ''' A stand-alone procedure has no PACKAGE_NAME and is asked for under its own name.
+    ''' </summary>
+    Protected Overrides Function getParameterSQL() As String
+
+        Dim strSQLData As String
+        strSQLData = "" _
+            & " select " _
+            & "         ARGUMENT_NAME" _
+            & " ,        IN_OUT" _
+            & " from USER_ARGUMENTS" _
+            & " where OBJECT_NAME = :name" _
+            & " and   nvl(PACKAGE_NAME, OBJECT_NAME) = :package" _
+            & " and   ARGUMENT_NAME IS NOT NULL " _
+            & " order by POSITION "
+
+        Return strSQLData
+    End Function
+
     Public Overrides Sub getMeireiS(ByRef i_slMeireiS As SortedList)
 
         MyBase.getMeireiS(i_slMeireiS)

@@ -693,6 +693,92 @@ Public Class clsSQLHelperPlus : Implements IDisposable
 
     End Sub
 
+#Region "  ストアド実行"
+
+    Private m_objMethod As clsSPMethod = Nothing
+    Private m_aryValue As ArrayList = Nothing
+
+    ''' <summary>
+    ''' Calls the stored procedure with the values in the order of its ParamList, in this session's
+    ''' transaction. Its DBMS_OUTPUT lines, out values and errors come back as messages.
+    ''' </summary>
+    Public Function ExecuteStored(ByVal i_objMethod As clsSPMethod, ByVal i_aryValue As ArrayList) As Integer
+
+        MessageFlg = True
+        m_objMethod = i_objMethod
+        m_aryValue = i_aryValue
+        CloseFlg = False
+        Dim th As New System.Threading.Thread(AddressOf ExecuteStored)
+        th.Start()
+        Return 0
+    End Function
+
+    Public Sub ExecuteStored()
+        m_RetCode = 9
+        Dim Cancel As Boolean = False
+        Dim strName As String = m_objMethod.Name
+        ' A package's procedure is called as PACKAGE.PROCEDURE.
+        If m_objMethod.ShikibetsuName <> m_objMethod.Name Then
+            strName = m_objMethod.ShikibetsuName & "." & m_objMethod.Name
+        End If
+
+        If Not OnStart Is Nothing Then
+            OnStart.Invoke()
+        End If
+        Try
+            If Not OnSQLExecute Is Nothing Then
+                OnSQLExecute.Invoke(strName & "(" & String.Join(", ", m_aryValue.ToArray) & ")", Cancel)
+            End If
+            Call StartMessage()
+
+            Dim objCmd As DbCommand = m_objDB.createDBCommand(strName, m_objConn)
+            objCmd.Transaction = m_objTran
+            objCmd.CommandType = CommandType.StoredProcedure
+            For i As Integer = 0 To m_objMethod.ParamList.Count - 1
+                Dim objParam As DbParameter = objCmd.CreateParameter
+                objParam.DbType = DbType.String
+                objParam.ParameterName = m_objMethod.ParamList(i).Name
+                objParam.Direction = m_objMethod.ParamList(i).Type
+                objParam.Size = m_objMethod.ParamList(i).DataLength
+                ' An empty value is passed as NULL.
+                If m_aryValue(i) Is Nothing OrElse m_aryValue(i).ToString = "" Then
+                    objParam.Value = DBNull.Value
+                Else
+                    objParam.Value = m_aryValue(i).ToString
+                End If
+                objCmd.Parameters.Add(objParam)
+            Next
+            objCmd.ExecuteNonQuery()
+
+            Dim strMessage As String = "正常に実行しました。" & vbCrLf
+            For Each objParam As DbParameter In objCmd.Parameters
+                If objParam.Direction <> ParameterDirection.Input Then
+                    strMessage = strMessage & objParam.ParameterName & " = " & objParam.Value.ToString & vbCrLf
+                End If
+            Next
+            strMessage = strMessage & GetMessageStored()
+            If Not OnSimpleMessage Is Nothing Then
+                OnSimpleMessage.Invoke(strMessage)
+            End If
+            m_RetCode = 0
+
+        Catch ex As Exception
+            If Not OnSQLException Is Nothing Then
+                OnSQLException.Invoke(ex.Message)
+            End If
+            If Not OnSimpleMessage Is Nothing Then
+                OnSimpleMessage.Invoke(ex.Message)
+            End If
+        Finally
+            If Not OnEnd Is Nothing Then
+                OnEnd.Invoke()
+            End If
+
+        End Try
+    End Sub
+
+#End Region
+
 #Region "  SQL実行処理"
 
     ''' <summary>

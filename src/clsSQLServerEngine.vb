@@ -233,6 +233,22 @@ Public Class clsSQLServerEngine
 
 
     ''' <summary>
+    ''' A procedure's parameters are its rows in syscolumns.
+    ''' </summary>
+    Protected Overrides Function getParameterSQL() As String
+        Dim wSQL As String
+        wSQL = " select " & _
+               "         B.name as ARGUMENT_NAME" & _
+               " ,        case B.isoutparam when 1 then 'OUT' else 'IN' end as IN_OUT" & _
+               " from syscolumns B " & _
+               " inner join sysobjects A on A.id = B.id " & _
+               " where A.name = @name " & _
+               " and A.xtype = 'P' " & _
+               " order by B.colid "
+        Return wSQL
+    End Function
+
+    ''' <summary>
     ''' 命令一覧取得
     ''' </summary>
     ''' <param name="i_slMeireiS"></param>

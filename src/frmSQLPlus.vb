@@ -228,6 +228,10 @@ Public Class frmSQLPlus
         frmMain.Activate()
     End Sub
 
+    Private Sub tsbStoredP_Click(sender As Object, e As EventArgs) Handles tsbStoredP.Click
+        frmStoredP.ShowExecute(m_objPlus)
+    End Sub
+
     Private Sub tsbMain_Click(sender As Object, e As EventArgs) Handles tsbMain.Click
         frmMain.Activate()
     End Sub

@@ -25,11 +25,13 @@ Public Class StubCatalog
         "CREATE TEMP VIEW user_cons_columns AS SELECT 'PK_' || TABLE_NAME AS CONSTRAINT_NAME, TABLE_NAME, COLUMN_NAME, PK AS POSITION FROM stub_cols WHERE PK > 0",
         "CREATE TEMP VIEW USER_OBJECTS AS SELECT m.name AS OBJECT_NAME, CASE m.type WHEN 'view' THEN 'VIEW' ELSE 'TABLE' END AS OBJECT_TYPE FROM main.sqlite_master m WHERE" & USER_TABLES & "UNION ALL SELECT name, type FROM main.stub_objects",
         "CREATE TEMP VIEW USER_PROCEDURES AS SELECT name AS OBJECT_NAME, NULL AS PROCEDURE_NAME, type AS OBJECT_TYPE FROM main.stub_objects WHERE type IN ('PROCEDURE', 'FUNCTION', 'PACKAGE') UNION SELECT package_name, procedure_name, 'PACKAGE' FROM main.stub_members WHERE package_name IS NOT NULL",
+        "CREATE TEMP VIEW USER_ARGUMENTS AS SELECT procedure_name AS OBJECT_NAME, package_name AS PACKAGE_NAME, argument_name AS ARGUMENT_NAME, position AS POSITION, data_type AS DATA_TYPE, in_out AS IN_OUT FROM main.stub_members WHERE position > 0",
         "CREATE TEMP VIEW user_errors AS SELECT NULL AS NAME, NULL AS TYPE, 0 AS SEQUENCE, 0 AS LINE, 0 AS POSITION, NULL AS TEXT WHERE 0",
         "CREATE TEMP VIEW sysobjects AS SELECT m.rowid AS id, m.name AS name, CASE m.type WHEN 'view' THEN 'V' ELSE 'U' END AS xtype, CASE m.type WHEN 'view' THEN 'V' ELSE 'U' END AS type, 1 AS status, 0 AS parent_obj FROM main.sqlite_master m WHERE" & USER_TABLES &
             "UNION ALL SELECT DISTINCT TABLE_ID + 1000000, 'PK_' || TABLE_NAME, 'PK', 'PK', 1, TABLE_ID FROM stub_cols WHERE PK > 0 " &
             "UNION ALL SELECT rowid + 2000000, name, 'P', 'P', 1, 0 FROM main.stub_objects WHERE type = 'PROCEDURE'",
-        "CREATE TEMP VIEW syscolumns AS SELECT TABLE_ID AS id, COLUMN_NAME AS name, COLUMN_ID AS colid, COLUMN_ID AS colorder, lower(DATA_TYPE) AS xtype, lower(DATA_TYPE) AS xusertype FROM stub_cols",
+        "CREATE TEMP VIEW syscolumns AS SELECT TABLE_ID AS id, COLUMN_NAME AS name, COLUMN_ID AS colid, COLUMN_ID AS colorder, lower(DATA_TYPE) AS xtype, lower(DATA_TYPE) AS xusertype, 0 AS isoutparam FROM stub_cols " &
+            "UNION ALL SELECT o.rowid + 2000000, a.argument_name, a.position, a.position, lower(a.data_type), lower(a.data_type), a.in_out <> 'IN' FROM main.stub_objects o JOIN main.stub_members a ON a.package_name IS NULL AND a.procedure_name = o.name AND a.position > 0 WHERE o.type = 'PROCEDURE'",
         "CREATE TEMP VIEW sysindexes AS SELECT DISTINCT TABLE_ID AS id, 1 AS indid, 'PK_' || TABLE_NAME AS name FROM stub_cols WHERE PK > 0",
         "CREATE TEMP VIEW sysindexkeys AS SELECT TABLE_ID AS id, 1 AS indid, COLUMN_ID AS colid, PK AS keyno FROM stub_cols WHERE PK > 0",
         "CREATE TEMP VIEW systypes AS SELECT DISTINCT lower(DATA_TYPE) AS name, lower(DATA_TYPE) AS xtype, lower(DATA_TYPE) AS xusertype FROM stub_cols"}
@@ -103,6 +105,18 @@ Public Class StubCatalog
             If strPackage Is DBNull.Value Then Exit For
         Next
         Return True
+    End Function
+End Class
+
+''' <summary>
+''' Stand-in (stubs/): Oracle's NVL.
+''' </summary>
+<SqliteFunction(Name:="NVL", Arguments:=2, FuncType:=FunctionType.Scalar)>
+Public Class StubNvl
+    Inherits SqliteFunction
+
+    Public Overrides Function Invoke(ByVal args() As Object) As Object
+        Return If(args(0) Is Nothing OrElse args(0) Is DBNull.Value, args(1), args(0))
     End Function
 End Class
 

@@ -114,13 +114,17 @@ Public Class StubCommand
     ''' Oracle SQL that SQLite lacks, outside quoted text.
     ''' </summary>
     Private Shared Function Translate(ByVal i_strSQL As String) As String
-        Dim aryPart() As String = Regex.Split(i_strSQL, "('(?:[^']|'')*')")
-        For i As Integer = 0 To aryPart.Length - 1 Step 2
-            aryPart(i) = Regex.Replace(aryPart(i), "\bSYSDATE\b", "datetime('now', 'localtime')", RegexOptions.IgnoreCase)
-        Next
-        Dim strSQL As String = String.Join("", aryPart)
+        Dim strSQL As String = ReplaceOutsideQuotes(i_strSQL, "\bSYSDATE\b", "datetime('now', 'localtime')")
         If strSQL.Contains("(+)") Then strSQL = OuterJoin(strSQL)
         Return strSQL
+    End Function
+
+    Private Shared Function ReplaceOutsideQuotes(ByVal i_strSQL As String, ByVal i_strPattern As String, ByVal i_strReplace As String) As String
+        Dim aryPart() As String = Regex.Split(i_strSQL, "('(?:[^']|'')*')")
+        For i As Integer = 0 To aryPart.Length - 1 Step 2
+            aryPart(i) = Regex.Replace(aryPart(i), i_strPattern, i_strReplace, RegexOptions.IgnoreCase)
+        Next
+        Return String.Join("", aryPart)
     End Function
 
     ''' <summary>
@@ -183,6 +187,32 @@ Public Class StubCommand
             End If
             Return -1
         End If
-        Throw New NotSupportedException("スタンドイン: ストアド " & CommandText & " は実行できません")
+        Return RunProcedure()
+    End Function
+
+    ''' <summary>
+    ''' A kept procedure (PACKAGE.PROCEDURE or PROCEDURE): its body runs as a block, with the
+    ''' command's parameters in place of the procedure's parameters of the same names.
+    ''' </summary>
+    Private Function RunProcedure() As Integer
+        Dim aryName() As String = CommandText.Trim.ToUpper.Split("."c)
+        Dim strProc As String = Regex.Escape(aryName(aryName.Length - 1))
+        Dim objSource As Object
+        Using objCmd As SqliteCommand = m_objConn.Inner.CreateCommand
+            objCmd.CommandText = "SELECT source FROM stub_objects WHERE name = @p0 AND type = @p1"
+            objCmd.Parameters.Add(New SqliteParameter("@p0", aryName(0)))
+            objCmd.Parameters.Add(New SqliteParameter("@p1", If(aryName.Length > 1, "PACKAGE BODY", "PROCEDURE")))
+            objSource = objCmd.ExecuteScalar
+        End Using
+        Dim objBody As Match = Regex.Match(Convert.ToString(objSource), "\bPROCEDURE\s+""?" & strProc & "\b.*?\b(?:IS|AS)\b.*?\bBEGIN\b(.*?)\bEND\b\s*(?:""?" & strProc & """?)?\s*;", RegexOptions.IgnoreCase Or RegexOptions.Singleline)
+        If Not objBody.Success Then
+            Throw New InvalidOperationException("スタンドイン: ストアド " & CommandText & " がありません")
+        End If
+        Dim strBody As String = objBody.Groups(1).Value
+        For Each objParam As DbParameter In m_objParams
+            strBody = ReplaceOutsideQuotes(strBody, "(?<![:@$\w])" & Regex.Escape(objParam.ParameterName) & "\b", ":" & objParam.ParameterName)
+        Next
+        RunBlock(strBody)
+        Return -1
     End Function
 End Class

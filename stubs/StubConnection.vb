@@ -15,6 +15,7 @@ Public Class StubConnection
     Shared Sub New()
         SqliteFunction.RegisterFunction(GetType(StubLengthB))
         SqliteFunction.RegisterFunction(GetType(StubToDate))
+        SqliteFunction.RegisterFunction(GetType(StubNvl))
     End Sub
 
     Public Overrides Property ConnectionString As String
