@@ -5,6 +5,9 @@
 ''' - A BEGIN ... END; block runs its statements in order (no variables, IF, loops or exception
 '''   handlers); DBMS_OUTPUT.PUT_LINE(expr) evaluates expr and keeps the line for
 '''   DBMS_OUTPUT.GET_LINE (CommandType.StoredProcedure with the out parameters line and status).
+''' - CommandType.StoredProcedure PACKAGE.PROCEDURE or PROCEDURE runs the kept procedure's body as
+'''   a block, its parameters replaced by the command's parameters of the same names (in values
+'''   only: nothing is assigned to out parameters).
 ''' - Oracle's "a = b(+)" outer join becomes a LEFT JOIN, SYSDATE the local time; LENGTHB and
 '''   TO_DATE are SQLite functions of StubCatalog.
 ''' </summary>
