@@ -5,7 +5,7 @@
 ''' Mono's DbProviderFactories keeps its own System.Data.SqlClient ahead of any config entry, so
 ''' Register points both invariant names at this factory in the running process; the start command
 ''' and the tests call it. Run as a program:
-'''   SQLHelperS.Stubs.exe SQLHelperS.exe          starts the program with the stand-in registered
+'''   SQLHelperS.Stubs.exe [SQLHelperS.exe]        starts the program with the stand-in registered
 '''   SQLHelperS.Stubs.exe script.sql folder/name  makes folder/name.db from a script whose
 '''                                                statements are separated by lines holding "/"
 ''' </summary>
@@ -46,13 +46,16 @@ Public Class StubFactory
     End Sub
 
     Public Shared Sub Main(ByVal i_args() As String)
-        If i_args.Length = 1 Then
+        If i_args.Length < 2 Then
+            ' The program's 新規Window starts this process again with no arguments.
+            Dim strExe As String = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "SQLHelperS.exe")
+            If i_args.Length = 1 Then strExe = IO.Path.GetFullPath(i_args(0))
             Dim objSetup As New AppDomainSetup
-            objSetup.ApplicationBase = IO.Path.GetDirectoryName(IO.Path.GetFullPath(i_args(0)))
-            objSetup.ConfigurationFile = IO.Path.GetFullPath(i_args(0)) & ".config"
+            objSetup.ApplicationBase = IO.Path.GetDirectoryName(strExe)
+            objSetup.ConfigurationFile = strExe & ".config"
             Dim objDomain As AppDomain = AppDomain.CreateDomain("SQLHelperS", Nothing, objSetup)
             objDomain.DoCallBack(AddressOf Register)
-            objDomain.ExecuteAssembly(IO.Path.GetFullPath(i_args(0)))
+            objDomain.ExecuteAssembly(strExe)
             Return
         End If
         IO.File.WriteAllBytes(i_args(1) & ".db", New Byte() {})
