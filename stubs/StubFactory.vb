@@ -26,10 +26,6 @@ Public Class StubFactory
         Return New DbConnectionStringBuilder
     End Function
 
-    Public Overrides Function CreateParameter() As DbParameter
-        Return New SqliteParameter
-    End Function
-
     Public Shared Sub Register()
         DbProviderFactories.GetFactoryClasses()
         Dim tblProvider As DataTable = GetType(DbProviderFactories).GetField("_providerTable", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).GetValue(Nothing)
