@@ -87,6 +87,7 @@ Partial Class frmConnect
         'cbDBType
         '
         Me.cbDBType.AutoCompleteCustomSource.AddRange(New String() {"Oracle", "SQL Server"})
+        Me.cbDBType.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
         Me.cbDBType.FormattingEnabled = True
         Me.cbDBType.Items.AddRange(New Object() {"Oracle", "SQL Server"})
         Me.cbDBType.Location = New System.Drawing.Point(28, 264)

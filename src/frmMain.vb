@@ -1418,7 +1418,7 @@ Public Class frmMain
         If TitleKanri.IsTitle(Title) Is Nothing Then
             TitleData.Title = Title
             Meisho = Title
-            TitleKanri.Save()
+            SaveTitleData()
         Else
             MsgBox("この名称は他で使われています。", MsgBoxStyle.Critical, "識別名の設定")
         End If

@@ -32,11 +32,12 @@ Public Class frmTitleList
             Dim strTitle As String = CStr(Me.lbTitleList.Items(intNum))
             objTitleData = objTitleKanri.GetTitle(strTitle)
 
-            ' Password and schema are copied only together with an empty user, never on their own.
+            ' Password, schema and type are copied only together with an empty user, never on their own.
             If objTitleData.User = "" Then
                 objTitleData.User = i_DBKanri.NowDB.UserID
                 objTitleData.Password = i_DBKanri.NowDB.Password
                 objTitleData.Schema = i_DBKanri.NowDB.Schema
+                objTitleData.DBType = i_DBKanri.NowDB.DBType
 
             End If
 
