@@ -516,15 +516,14 @@ Public Class clsKouhoKanri
         Call KouhoSubList.Clear()
 
         ' All Check methods follow one pattern. The fields the worker reads are set first and the
-        ' lists cleared. The worker is started, and the UI thread pumps messages every 50 ms until
-        ' it ends, so the call returns with the finished lists while the window keeps repainting.
+        ' lists cleared. The worker is started, and the UI thread waits until it ends, so the call
+        ' returns with the finished lists.
         Dim objThread As New System.Threading.Thread(New System.Threading.ThreadStart(AddressOf CheckMeireiSList))
         objThread.Start()
 
-        ' DoEvents lets other UI events run meanwhile. Words, KouhoListBox and the candidate lists
-        ' are shared fields and must not change until the worker ends.
+        ' No UI event is run meanwhile: Words, KouhoListBox and the candidate lists are shared
+        ' fields and must not change until the worker ends.
         While objThread.IsAlive
-            System.Windows.Forms.Application.DoEvents()
             System.Threading.Thread.Sleep(50)
         End While
 
@@ -586,7 +585,6 @@ Public Class clsKouhoKanri
         objThread.Start()
 
         While objThread.IsAlive
-            System.Windows.Forms.Application.DoEvents()
             System.Threading.Thread.Sleep(50)
         End While
 
@@ -637,7 +635,6 @@ Public Class clsKouhoKanri
         objThread.Start()
 
         While objThread.IsAlive
-            System.Windows.Forms.Application.DoEvents()
             System.Threading.Thread.Sleep(50)
         End While
 
@@ -746,7 +743,6 @@ Public Class clsKouhoKanri
         objThread.Start()
 
         While objThread.IsAlive
-            System.Windows.Forms.Application.DoEvents()
             System.Threading.Thread.Sleep(50)
         End While
 
@@ -802,7 +798,6 @@ Public Class clsKouhoKanri
             objThread.Start()
 
             While objThread.IsAlive
-                System.Windows.Forms.Application.DoEvents()
                 System.Threading.Thread.Sleep(50)
             End While
             objThread = Nothing
@@ -814,7 +809,6 @@ Public Class clsKouhoKanri
         objThread.Start()
 
         While objThread.IsAlive
-            System.Windows.Forms.Application.DoEvents()
             System.Threading.Thread.Sleep(50)
         End While
         objThread = Nothing
@@ -854,62 +848,65 @@ Public Class clsKouhoKanri
 
         ' Every ordered pair of distinct tables gets three templates, so both directions appear.
         ' Three tables give six pairs and up to eighteen candidates.
-        For Each strSoto In TableNameList.Keys
-            For Each strGai In TableNameList.Keys
-                If strSoto <> strGai Then
-                    strTableName1 = "【" + CStr(TableNameList.Item(strSoto)) + "】"
-                    strTableName2 = "【" + CStr(TableNameList.Item(strGai)) + "】"
-                    'テーブルことに作成
-                    strTableKouho = "where(結合)" + strTableName1 + " = " + strTableName2
-                    If AllFlg OrElse strTableKouho.ToLower.IndexOf(strWords) = 0 Then
-                        objColumnKouho1 = New clsKouhoData
-                        objColumnKouho1.Type = -1
-                        objColumnKouho1.Key = strTableKouho
-                        objColumnKouho1.Data = MakeSelectColumnWhereKey(strSoto, strGai)
-                        KouhoList.Add(objColumnKouho1.Key, objColumnKouho1)
+        Try
+            For Each strSoto In TableNameList.Keys
+                For Each strGai In TableNameList.Keys
+                    If strSoto <> strGai Then
+                        strTableName1 = "【" + CStr(TableNameList.Item(strSoto)) + "】"
+                        strTableName2 = "【" + CStr(TableNameList.Item(strGai)) + "】"
+                        'テーブルことに作成
+                        strTableKouho = "where(結合)" + strTableName1 + " = " + strTableName2
+                        If AllFlg OrElse strTableKouho.ToLower.IndexOf(strWords) = 0 Then
+                            objColumnKouho1 = New clsKouhoData
+                            objColumnKouho1.Type = -1
+                            objColumnKouho1.Key = strTableKouho
+                            objColumnKouho1.Data = MakeSelectColumnWhereKey(strSoto, strGai)
+                            KouhoList.Add(objColumnKouho1.Key, objColumnKouho1)
+
+                        End If
+
+                        'テーブルことに作成
+                        strTableKouho = "select(差違)" + strTableName1 + " = " + strTableName2
+                        If AllFlg OrElse strTableKouho.ToLower.IndexOf(strWords) = 0 Then
+                            objColumnKouho1 = New clsKouhoData
+                            objColumnKouho1.Type = -1
+                            objColumnKouho1.Key = strTableKouho
+                            objColumnKouho1.Data = MakeSelectColumnHikakuWith(strSoto, strGai, True)
+                            KouhoList.Add(objColumnKouho1.Key, objColumnKouho1)
+
+                        End If
+
+                        'テーブルことに作成
+                        strTableKouho = "select(差違のみ)" + strTableName1 + " = " + strTableName2
+                        If AllFlg OrElse strTableKouho.ToLower.IndexOf(strWords) = 0 Then
+                            objColumnKouho1 = New clsKouhoData
+                            objColumnKouho1.Type = -1
+                            objColumnKouho1.Key = strTableKouho
+                            objColumnKouho1.Data = MakeSelectColumnHikakuWith(strSoto, strGai, False)
+                            KouhoList.Add(objColumnKouho1.Key, objColumnKouho1)
+
+                        End If
+
 
                     End If
-
-                    'テーブルことに作成
-                    strTableKouho = "select(差違)" + strTableName1 + " = " + strTableName2
-                    If AllFlg OrElse strTableKouho.ToLower.IndexOf(strWords) = 0 Then
-                        objColumnKouho1 = New clsKouhoData
-                        objColumnKouho1.Type = -1
-                        objColumnKouho1.Key = strTableKouho
-                        objColumnKouho1.Data = MakeSelectColumnHikakuWith(strSoto, strGai, True)
-                        KouhoList.Add(objColumnKouho1.Key, objColumnKouho1)
-
-                    End If
-
-                    'テーブルことに作成
-                    strTableKouho = "select(差違のみ)" + strTableName1 + " = " + strTableName2
-                    If AllFlg OrElse strTableKouho.ToLower.IndexOf(strWords) = 0 Then
-                        objColumnKouho1 = New clsKouhoData
-                        objColumnKouho1.Type = -1
-                        objColumnKouho1.Key = strTableKouho
-                        objColumnKouho1.Data = MakeSelectColumnHikakuWith(strSoto, strGai, False)
-                        KouhoList.Add(objColumnKouho1.Key, objColumnKouho1)
-
-                    End If
+                Next
+            Next
 
 
+            'テーブル
+            For Each strTableKouho In TableList.Keys
+                If AllFlg OrElse strTableKouho.ToLower.IndexOf(strWords) = 0 Then
+                    ' Tables go to KouhoSubList with " - テーブル" appended, so their keys cannot collide
+                    ' there with a column of the same name. Both prefix and substring matches land in
+                    ' this list.
+                    KouhoSubList.Add(strTableKouho + " - テーブル", TableList.Item(strTableKouho))
+                ElseIf strWords.Length >= 3 AndAlso strTableKouho.ToLower.IndexOf(strWords) <> -1 Then
+                    KouhoSubList.Add(strTableKouho + " - テーブル", TableList.Item(strTableKouho))
                 End If
             Next
-        Next
-
-
-        'テーブル
-        For Each strTableKouho In TableList.Keys
-            If AllFlg OrElse strTableKouho.ToLower.IndexOf(strWords) = 0 Then
-                ' Tables go to KouhoSubList with " - テーブル" appended, so their keys cannot collide
-                ' there with a column of the same name. Both prefix and substring matches land in
-                ' this list.
-                KouhoSubList.Add(strTableKouho + " - テーブル", TableList.Item(strTableKouho))
-            ElseIf strWords.Length >= 3 AndAlso strTableKouho.ToLower.IndexOf(strWords) <> -1 Then
-                KouhoSubList.Add(strTableKouho + " - テーブル", TableList.Item(strTableKouho))
-            End If
-        Next
-
+        Catch ex As Exception
+            ErrorMessage = ex.Message
+        End Try
 
     End Sub
 
@@ -1469,7 +1466,6 @@ Public Class clsKouhoKanri
         objThread.Start()
 
         While objThread.IsAlive
-            System.Windows.Forms.Application.DoEvents()
             System.Threading.Thread.Sleep(50)
         End While
 
@@ -1946,7 +1942,7 @@ Public Class clsKouhoKanri
             intNext = 1
             For Each objData1 As clsKouhoData In alColumn
                 'colunの開始
-                If blFlgTemp Then
+                If blFlgTemp AndAlso strColumnList.ContainsKey(objData1.Data) Then
                     strSelectKouho1 += vbCrLf + "," + vbTab
                     strAndKouho += vbCrLf + vbTab + "or " + vbTab
                     blFlgTemp = False
@@ -2219,7 +2215,6 @@ Public Class clsKouhoKanri
         objThread.Start()
 
         While objThread.IsAlive
-            System.Windows.Forms.Application.DoEvents()
             System.Threading.Thread.Sleep(50)
         End While
 

@@ -196,12 +196,13 @@ Public Class clsSQLServerEngine
 		wSQL = wSQL & " select " & _
 			   "         A.name as B_TABLE_NAME" & _
 			   " ," & vbTab & vbTab & "B.name as B_COLUMN_NAME" & _
-			   " ," & vbTab & vbTab & "B_DATA_TYPE" & _
+			   " ," & vbTab & vbTab & "D.name as B_DATA_TYPE" & _
 			   " ," & vbTab & vbTab & "''  as COLUMN_JNAME" & _
 			   " ," & vbTab & vbTab & "0 as DSIZE" & _
 			   " ," & vbTab & vbTab & "C.KEYS as C_KEY " & _
 			   " from syscolumns B " & _
 			   " inner join sysobjects A on A.id = B.id " & _
+			   " left outer join systypes D on B.xtype = D.xusertype " & _
 			   " left outer join (select xa.name as TABLE_NAME, xb.name as COLUMN_NAME, xt.name as B_DATA_TYPE, 'P' as KEYS " & _
 			   " from sysobjects xa " & _
 			   " inner join syscolumns xb on xa.id = xb.id " & _

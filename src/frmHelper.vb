@@ -254,7 +254,7 @@ Public Class frmHelper
                 End If
 
                 NowMain.EditableFlg = False
-                NowMain.rtMain.SelectedText = wkKouhoData.Data
+                NowMain.rtMain.SelectedText = wkKouhoData.Data.Replace(vbCrLf, vbLf)
                 NowMain.changeFontColors()
                 NowMain.EditableFlg = True
 

@@ -715,11 +715,15 @@ Public Class frmMain
                                         End If
                                     End If
                                     cstrReturn = KouhoKanri.GetJapanColumn(strT, TableName)
-                                    If cstrReturn <> "" Then
+                                    If cstrReturn <> "" AndAlso cstrReturn <> TableName Then
                                         rtMain.SelectedText = cstrReturn
                                         Exit For
                                     End If
                                 Next
+                                ' With no Japanese name in any pinned table, the name itself is inserted.
+                                If cstrReturn = TableName Then
+                                    rtMain.SelectedText = cstrReturn
+                                End If
                             End If
                             e.Handled = True
                             Exit Sub
@@ -757,8 +761,10 @@ Public Class frmMain
                 Case Keys.H
                     Select Case e.KeyData
                         Case (Keys.H Or Keys.Control)
-                            SetMode(4, e)
-                            e.Handled = True
+                            ' The list opens after this key is done, so its backspace character is
+                            ' suppressed before the list's waits let it reach the editor.
+                            e.SuppressKeyPress = True
+                            BeginInvoke(New Action(Sub() SetMode(4, e)))
                             Exit Sub
                     End Select
                 Case Keys.B
@@ -827,12 +833,12 @@ Public Class frmMain
                         e.Handled = True
                         Exit Sub
                     End If
-                ' Ctrl+0 clears every table slot and the package list at once.
+                ' Ctrl+0 clears every table slot and the package at once.
                 Case Keys.D0, Keys.NumPad0
                     If (e.KeyData = (Keys.Control Or Keys.D0)) OrElse _
                        (e.KeyData = (Keys.Control Or Keys.NumPad0)) Then
                         ClearNowTableList()
-                        NowPackageList.Clear()
+                        NowPackage = ""
                         frmHelper.Visible = False
                         e.Handled = True
                         Exit Sub
@@ -842,7 +848,10 @@ Public Class frmMain
                         Case (Keys.Space Or Keys.Control)
                             frmHelper.AllFlg = True
                             KouhoKanri.AllFlg = True
-                            e.Handled = True
+                            ' The space is typed here, after this key is done, as not every platform
+                            ' types one for Ctrl+Space; the full list opens with it.
+                            e.SuppressKeyPress = True
+                            BeginInvoke(New Action(Sub() rtMain.SelectedText = " "))
                             Exit Sub
                     End Select
             End Select
@@ -971,14 +980,11 @@ Public Class frmMain
             End If
         End While
         While intPos < strData.Length
-            intPos = intPos + 1
-            If intPos >= strData.Length Then
-                Exit While
-            End If
             chrMoji = strData.Substring(intPos, 1)
             If chrMoji = " " OrElse chrMoji = vbCr OrElse chrMoji = "." Or chrMoji = vbTab OrElse chrMoji = vbLf Then
                 Exit While
             End If
+            intPos = intPos + 1
         End While
         ' Empty text gives an empty string.
         If intPos <> 0 AndAlso intPos <> intStartPos Then
@@ -1653,7 +1659,7 @@ Public Class frmMain
         Select Case i_intMode
             Case 0
                 ClearNowTableList()
-                NowPackageList.Clear()
+                NowPackage = ""
                 frmHelper.Visible = False
             Case 3
                 ExecuteSetValue()

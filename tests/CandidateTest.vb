@@ -28,6 +28,12 @@ Public Class CandidateTest
         Assert.Equal(New Object() {"ADD_DEPT()"}, lbKouho.Items.Cast(Of Object).ToArray)
         objKouho.CheckColumnList(lbKouho, "en", "EMP")
         Assert.Contains(Of Object)("ENAME", lbKouho.Items.Cast(Of Object))
+
+        ' diff template of two pinned tables: no separator after the last shared column
+        Dim htTable As New Hashtable From {{"1", "DEPT"}, {"2", "EMP"}}
+        objKouho.CheckColumnList(lbKouho, "select(", htTable)
+        Dim strDiff As String = CType(objKouho.KouhoList("select(差違)【1】 = 【2】"), clsKouhoData).Data
+        Assert.Contains("end as C_3" & vbCrLf & "from " & vbTab & "DEPT A", strDiff)
     End Sub
 
     <Fact>
@@ -39,7 +45,7 @@ Public Class CandidateTest
         Assert.Equal(New Object() {"DEPT", "EMP"}, objKouho.GetTableList.Keys.Cast(Of Object).ToArray)
         Dim aryColumn As ArrayList = objKouho.GetColumnList("EMP")
         Assert.Equal(New Boolean() {True, False, False, False}, aryColumn.ToArray.Select(Function(o) CType(o, clsKouhoData).KeyFlg).ToArray)
-        Assert.Equal(3, CType(aryColumn(0), clsKouhoData).DataType)
+        Assert.Equal(New Integer() {3, 1, 4, 3}, aryColumn.ToArray.Select(Function(o) CType(o, clsKouhoData).DataType).ToArray)
 
         Dim lbKouho As New ListBox
         objKouho.CheckList(lbKouho, "rai")
