@@ -223,9 +223,8 @@ Public Class clsSQLHelperPlus : Implements IDisposable
 
     ''' <summary>
     ''' This builds "delete from table where k1 = v1 and k2 = v2" from m_KeyList. A key's
-    ''' position in m_ColumnList selects both its type in m_ColumnInfoList and its value in the
-    ''' row, so all three must be in the same column order. With an empty key list the statement
-    ''' has no where clause.
+    ''' position in m_ColumnList selects its value in the row, and its name its type. With an
+    ''' empty key list the statement has no where clause.
     ''' </summary>
     Private Function MakeDeleteSQLFromKey(ByRef i_strCols As String()) As String
         Dim strSQL As String = ""
@@ -240,7 +239,7 @@ Public Class clsSQLHelperPlus : Implements IDisposable
             End If
             Dim strKey As String = m_Loader.m_KeyList(ii)
             Dim lngkeyindex As Integer = m_Loader.m_ColumnList.IndexOf(strKey)
-            Dim clsTypeInfo As clsKouhoData = m_Loader.m_ColumnInfoList(lngkeyindex)
+            Dim clsTypeInfo As clsKouhoData = GetKouhoData(strKey)
             strSQLWhere += clsTypeInfo.Data & " = "
             ' Types 0 to 2 are quoted with embedded quotes doubled. Type 3 is checked as a
             ' number and written bare. Type 4 goes through TO_DATE with m_DateType.
@@ -278,8 +277,8 @@ Public Class clsSQLHelperPlus : Implements IDisposable
     ''' <summary>
     ''' This writes the column part of the insert for every checked entry and rebuilds
     ''' m_TypeList in the same order. MakeInsertSQLForData reads m_TypeList by position among
-    ''' checked columns, so both must be built from the same m_CheckList. m_CheckList and
-    ''' m_ColumnList must hold at least as many entries as m_ColumnInfoList.
+    ''' checked columns, so both must be built from the same m_CheckList. m_CheckList must hold
+    ''' at least as many entries as m_ColumnList.
     ''' </summary>
     Private Function MakeInsertSQLForColumn() As String
         Dim strSQL As String = ""
@@ -293,7 +292,7 @@ Public Class clsSQLHelperPlus : Implements IDisposable
         sb.Append(vbTab)
         m_Loader.m_TypeList.Clear()
         Dim lngCnt As Integer = 0
-        For ii As Integer = 0 To m_Loader.m_ColumnInfoList.Count - 1
+        For ii As Integer = 0 To m_Loader.m_ColumnList.Count - 1
             If m_Loader.m_CheckList(ii) = "1" Then
                 Dim strColumn As String = m_Loader.m_ColumnList(ii)
                 ' The name is resolved again so that Data, not a JData alias, goes into the
@@ -541,20 +540,21 @@ Public Class clsSQLHelperPlus : Implements IDisposable
 
     Private Function SplitSQL(ByRef i_strSQL As String) As ArrayList
         Dim arySQL As New ArrayList
-        ' The whole script is uppercased before splitting, and the pieces returned are these
-        ' uppercased copies. Quoted text in a script reaches the database in upper case.
-        Dim strTmp As String = i_strSQL.ToUpper
+        ' The split points are found in an uppercased copy; the pieces returned keep the
+        ' script's own letter case.
+        Dim strTmp As String = i_strSQL
+        Dim strUpper As String = i_strSQL.ToUpper
         Dim strType As String = ""
         Dim strName As String = ""
         Dim strEnd As String = ""
         Dim lngPoint As Int32 = 0
-        Call GetTypeName(strTmp, strType, strName)
+        Call GetTypeName(strUpper, strType, strName)
         ' Only the end of the first definition is searched for. Example: for "CREATE OR
         ' REPLACE PROCEDURE P1(A NUMBER) IS ... END P1;", GetTypeName yields P1, so the split
         ' comes just after "END P1;". When no such text is found, the rest of the script stays
         ' one piece.
         strEnd = "END " & strName & ";"
-        lngPoint = strTmp.IndexOf(strEnd)
+        lngPoint = strUpper.IndexOf(strEnd)
 
         If lngPoint = -1 Then
             arySQL.Add(strTmp)
@@ -569,7 +569,7 @@ Public Class clsSQLHelperPlus : Implements IDisposable
             If lngPoint >= 0 AndAlso lngPoint <= 5 Then
                 strTmp = strTmp.Substring(lngPoint + 1)
             End If
-            lngPoint = strTmp.IndexOf("SHOW ERROR")
+            lngPoint = strTmp.ToUpper.IndexOf("SHOW ERROR")
             If lngPoint >= 0 AndAlso lngPoint <= ERROR_NUM Then
                 strTmp = strTmp.Substring(lngPoint + "SHOW ERROR".Length)
             End If

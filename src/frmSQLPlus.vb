@@ -103,7 +103,9 @@ Public Class frmSQLPlus
     End Sub
 
     Private Sub btPaste_Click(sender As Object, e As EventArgs) Handles btPaste.Click
-        m_objPlus.ExecuteSQLs(rtbInput.Text)
+        ' Line breaks are widened to CRLF, as the editor's Ctrl+L does, because ExecuteSQLs splits
+        ' the text on CR.
+        m_objPlus.ExecuteSQLs(rtbInput.Text.Replace(vbLf, vbCrLf))
         rtbInput.Text = ""
     End Sub
     Public Sub ShowExecute(ByRef i_objDBData As clsDbData)
@@ -224,6 +226,7 @@ Public Class frmSQLPlus
 
     Private Sub frmSQLPlus_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
         SavePosition()
+        frmStoredP.Close()
         m_objPlus.Dispose()
         frmMain.Activate()
     End Sub

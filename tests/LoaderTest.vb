@@ -28,10 +28,11 @@ Public Class LoaderTest
     <Fact>
     Public Sub AppendWritesNullForEmptyFieldsAndDatesThroughToDate()
         Dim objData As clsDbData = MakeDb("load0", 1)
+        ' the header names three of the table's four columns
         Dim aryMessage As List(Of String) = Upload(objData, "emp@comma@y@append@n.csv",
-            "EMPNO,社員名,HIREDATE,DEPTNO" & vbCrLf & "8001,SCOTT,1987/04/19,20" & vbCrLf & "8002,,1987/05/23 10:30:05," & vbCrLf)
+            "EMPNO,社員名,HIREDATE" & vbCrLf & "8001,SCOTT,1987/04/19" & vbCrLf & "8002,,1987/05/23 10:30:05" & vbCrLf)
         Assert.Equal("2件中2件登録しました。", aryMessage.Last)
-        Assert.Equal("8001|SCOTT|1987-04-19 00:00:00|20;8002||1987-05-23 10:30:05|;",
+        Assert.Equal("8001|SCOTT|1987-04-19 00:00:00|;8002||1987-05-23 10:30:05|;",
                      Query(objData, "select EMPNO || '|' || ifnull(ENAME, '') || '|' || HIREDATE || '|' || ifnull(DEPTNO, '') || ';' from EMP where EMPNO > 8000 order by EMPNO").Split(New Char() {vbLf}, 2)(1).Replace(vbLf, ""))
         Assert.Contains("|3|", "|" & Query(objData, "select count(*) from EMP where EMPNO < 8000").Replace(vbLf, "|"))
     End Sub
@@ -46,7 +47,8 @@ Public Class LoaderTest
     <Fact>
     Public Sub DeleteByKeyReplacesTheRowsWithTheSameKey()
         Dim objData As clsDbData = MakeDb("load2", 1)
-        Dim aryMessage As List(Of String) = Upload(objData, "DEPT@COMMA@Y@DELADD@Y.csv", "DEPTNO,DNAME" & vbLf & "20,LAB" & vbLf & "30,SALES" & vbLf)
+        ' the key is not the first column of the file
+        Dim aryMessage As List(Of String) = Upload(objData, "DEPT@COMMA@Y@DELADD@Y.csv", "DNAME,DEPTNO" & vbLf & "LAB,20" & vbLf & "SALES,30" & vbLf)
         Assert.Contains(aryMessage, Function(s) s.Contains("delete from DEPT") AndAlso s.Contains("where DEPTNO = 20"))
         Assert.Equal("10|ACCOUNTING;20|LAB;30|SALES;", Query(objData, "select DEPTNO || '|' || DNAME || ';' from DEPT order by DEPTNO").Split(New Char() {vbLf}, 2)(1).Replace(vbLf, ""))
     End Sub

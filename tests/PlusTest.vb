@@ -50,6 +50,17 @@ Public Class PlusTest
     End Sub
 
     <Fact>
+    Public Sub ADroppedFileReachesTheDatabaseInItsOwnLetterCase()
+        Dim objData As clsDbData = MakeDb("plusfile", 1)
+        Dim strFile As String = IO.Path.Combine(DataFolder, "drop.sql")
+        IO.File.WriteAllText(strFile, "insert into dept values (91, 'drop1');" & vbCrLf & "commit;" & vbCrLf)
+        Using objPlus As clsSQLHelperPlus = NewPlus(objData)
+            Run(Sub() objPlus.ExecuteSQLFile(strFile))
+        End Using
+        Assert.Contains(vbLf & "drop1", Query(objData, "select DNAME from DEPT where DEPTNO = 91"))
+    End Sub
+
+    <Fact>
     Public Sub AFailingStatementStopsTheRestAndReportsTheError()
         Dim objData As clsDbData = MakeDb("plusng", 1)
         Using objPlus As clsSQLHelperPlus = NewPlus(objData)
