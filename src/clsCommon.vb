@@ -106,6 +106,14 @@ Public Class clsCommon
         MakeAngoOff = strAnsu
     End Function
 
+    ''' <summary>
+    ''' Writes a text box's text as the program writes its other files: Shift_JIS, with CRLF line
+    ''' ends, as RichTextBox.SaveFile writes plain text on Windows.
+    ''' </summary>
+    Public Shared Sub SaveText(ByVal i_strFile As String, ByVal i_strText As String)
+        System.IO.File.WriteAllText(i_strFile, i_strText.Replace(vbCrLf, vbLf).Replace(vbLf, vbCrLf), System.Text.Encoding.GetEncoding("shift_jis"))
+    End Sub
+
     Public Shared Function GetCode(bytes As Byte()) As System.Text.Encoding
         Dim len As Integer = bytes.Length
         Dim b1 As Byte, b2 As Byte, b3 As Byte, b4 As Byte

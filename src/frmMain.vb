@@ -364,7 +364,9 @@ Public Class frmMain
         ' The directory is stored with a trailing "\" for later file dialogs and for KouhoKanri.
         DBDataKanri.InitialDirectory = System.IO.Path.GetDirectoryName(i_strFileName) & "\"
         KouhoKanri.SetInitialDirectory(DBDataKanri.InitialDirectory)
-        rtMain.LoadFile(i_strFileName, RichTextBoxStreamType.PlainText)
+        ' Decoded as the script window decodes a file; the editor keeps LF line ends.
+        Dim bytFile As Byte() = System.IO.File.ReadAllBytes(i_strFileName)
+        rtMain.Text = clsCommon.GetCode(bytFile).GetString(bytFile).Replace(vbCrLf, vbLf)
         changeFontColors()
         EditableFlg = True
         Application.DoEvents()
@@ -640,10 +642,13 @@ Public Class frmMain
                             End If
                         Else
                             ' Indents each selected line. For "a" LF "b" LF this gives TAB "a" LF
-                            ' TAB "b" LF: the tab added after the final LF is dropped by the
-                            ' Substring, so the next line is not indented.
+                            ' TAB "b" LF: the tab added after a final LF is dropped, so the next
+                            ' line is not indented.
                             SelectString = SelectString.Replace(vbLf, vbLf & vbTab)
-                            SelectString = vbTab & SelectString.Substring(0, SelectString.Length - 1)
+                            If SelectString.EndsWith(vbLf & vbTab) Then
+                                SelectString = SelectString.Substring(0, SelectString.Length - 1)
+                            End If
+                            SelectString = vbTab & SelectString
                         End If
                         rtMain.SelectedText = SelectString
                         e.Handled = True
@@ -1016,7 +1021,7 @@ Public Class frmMain
             EditableFlg = False
             Application.DoEvents()
             Try
-                rtMain.SaveFile(SaveFileDialog1.FileName, RichTextBoxStreamType.PlainText)
+                clsCommon.SaveText(SaveFileDialog1.FileName, rtMain.Text)
                 DBDataKanri.InitialDirectory = System.IO.Path.GetDirectoryName(SaveFileDialog1.FileName) & "\"
                 KouhoKanri.SetInitialDirectory(DBDataKanri.InitialDirectory)
                 UpdateFlg = False
@@ -1129,7 +1134,7 @@ Public Class frmMain
             If Length > 30 Then
                 Start = 0
                 While True
-                    Start = rtMain.Find(strBuf, Start, RichTextBoxFinds.None)
+                    Start = FindSelect(strBuf, Start)
                     If Start < 0 Then
                         Exit While
                     End If
@@ -1207,10 +1212,10 @@ Public Class frmMain
     Private Sub changeFontColor(ByRef i_strWord As String, ByRef i_color As System.Drawing.Color)
         Dim Start As Integer = 0
         While True
-            ' Find without MatchCase ignores case. It also selects the match, and SelectionColor
+            ' Find without MatchCase ignores case. The match is selected, and SelectionColor
             ' then applies to that match. Moving on by 1 instead of by the word length also finds
             ' overlapping matches.
-            Start = rtMain.Find(i_strWord, Start, RichTextBoxFinds.None)
+            Start = FindSelect(i_strWord, Start)
             If Start < 0 Then
                 Exit While
             End If
@@ -1399,13 +1404,25 @@ Public Class frmMain
         End If
     End Sub
 
+    ''' <summary>
+    ''' RichTextBox.Find that also selects the match, as Mono's Find leaves the selection where it
+    ''' was. Returns the match's position, or -1.
+    ''' </summary>
+    Public Function FindSelect(ByRef i_strWord As String, ByVal i_intStart As Integer) As Integer
+        Dim intPos As Integer = rtMain.Find(i_strWord, i_intStart, RichTextBoxFinds.None)
+        If intPos <> -1 Then
+            rtMain.Select(intPos, i_strWord.Length)
+        End If
+        Return intPos
+    End Function
+
     Private Sub rtMain_MouseDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles rtMain.MouseDoubleClick
         Dim strData As String = GetMojiToEnd(rtMain)
         Dim intStartPos As Integer = rtMain.SelectionStart - strData.Length
         If intStartPos < 0 Then
             intStartPos = 0
         End If
-        rtMain.Find(strData, intStartPos, RichTextBoxFinds.None)
+        FindSelect(strData, intStartPos)
     End Sub
 
     Private Sub mnuSQLExecC_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuSQLExecC.Click
@@ -1446,7 +1463,7 @@ Public Class frmMain
             If intStartPos < 0 Then
                 intStartPos = 0
             End If
-            rtMain.Find(strData, intStartPos, RichTextBoxFinds.None)
+            FindSelect(strData, intStartPos)
             frmHelper.SimpleFlg = True
             KouhoKanri.SimpleFlg = True
             rtMain_TextChanged(rtMain, e)

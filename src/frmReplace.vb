@@ -6,7 +6,7 @@ Public Class frmReplace
         ' Searching from the selection end skips the match already selected; e.g. start 5, length
         ' 3 searches from 8.
         Dim NowPos As Integer = frmMain.rtMain.SelectionStart + frmMain.rtMain.SelectionLength
-        frmMain.rtMain.Find(moto, NowPos, RichTextBoxFinds.None)
+        frmMain.FindSelect(moto, NowPos)
 
         frmMain.rtMain.Focus()
     End Sub
@@ -22,13 +22,13 @@ Public Class frmReplace
         Dim NowPos As Integer = frmMain.rtMain.SelectionStart
 
         frmMain.EditableFlg = False
-        If frmMain.rtMain.Find(moto, NowPos, RichTextBoxFinds.None) <> -1 Then
+        If frmMain.FindSelect(moto, NowPos) <> -1 Then
             frmMain.rtMain.SelectedText = saki
             frmMain.changeFontColors()
         End If
         frmMain.EditableFlg = True
         ' Selects the next match from the same start, ready for another click.
-        frmMain.rtMain.Find(moto, NowPos, RichTextBoxFinds.None)
+        frmMain.FindSelect(moto, NowPos)
 
         frmMain.rtMain.Focus()
     End Sub
@@ -40,7 +40,7 @@ Public Class frmReplace
         frmMain.EditableFlg = False
 
         While NowPos <> -1
-            NowPos = frmMain.rtMain.Find(moto, NowPos, RichTextBoxFinds.None)
+            NowPos = frmMain.FindSelect(moto, NowPos)
             If NowPos <> -1 Then
                 frmMain.rtMain.SelectedText = saki
                 ' Resuming after the inserted text keeps it from being searched again; e.g. a

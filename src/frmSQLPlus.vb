@@ -190,7 +190,7 @@ Public Class frmSQLPlus
     End Sub
 
     Private Sub Timer1_Tick(sender As Object, e As EventArgs) Handles Timer1.Tick
-        rtbMain.SaveFile(m_FileName, RichTextBoxStreamType.PlainText)
+        clsCommon.SaveText(m_FileName, rtbMain.Text)
     End Sub
 
     Private Sub frmSQLPlus_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
@@ -201,11 +201,11 @@ Public Class frmSQLPlus
             End If
         End If
         ' The session log is always written, even if the user declines the save below.
-        rtbMain.SaveFile(m_FileName, RichTextBoxStreamType.PlainText)
+        clsCommon.SaveText(m_FileName, rtbMain.Text)
         If m_EditFlg Then
             If MsgBox("SQL結果を保存しますか？", MsgBoxStyle.YesNo, "SQL結果の保存") = MsgBoxResult.Yes Then
                 If SaveFileDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then
-                    rtbMain.SaveFile(SaveFileDialog1.FileName, RichTextBoxStreamType.PlainText)
+                    clsCommon.SaveText(SaveFileDialog1.FileName, rtbMain.Text)
                     ssErrorMessage.Text = "SQL結果ファイルを保存しました"
                     m_EditFlg = False
                 End If
@@ -218,7 +218,7 @@ Public Class frmSQLPlus
 
     Private Sub tsbSave_Click(sender As Object, e As EventArgs) Handles tsbSave.Click
         If SaveFileDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then
-            rtbMain.SaveFile(SaveFileDialog1.FileName, RichTextBoxStreamType.PlainText)
+            clsCommon.SaveText(SaveFileDialog1.FileName, rtbMain.Text)
             ssErrorMessage.Text = "SQL結果ファイルを保存しました"
             m_EditFlg = False
         End If
@@ -241,7 +241,7 @@ Public Class frmSQLPlus
 
     Private Sub Timer2_Tick(sender As Object, e As EventArgs) Handles Timer2.Tick
         If m_OnStatus = False Then
-            rtbMain.SaveFile(m_FileName, RichTextBoxStreamType.PlainText)
+            clsCommon.SaveText(m_FileName, rtbMain.Text)
             Application.DoEvents()
             Timer2.Enabled = False
             Dim lngWindowHandle As IntPtr
