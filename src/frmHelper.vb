@@ -263,9 +263,9 @@ Public Class frmHelper
                 NowMain.rtMain.SelectionStart = NowMain.rtMain.SelectionStart - wkKouhoData.BackCursorNum    'IF, ORの分
 
 
-                ' Only table keys go into the history.
-                If NowMain.KouhoKanri.IsTable(wkKouhoData.Key) Then
-                    NowMain.AddHistory(wkKouhoData.Key)
+                ' Only table names go into the history.
+                If NowMain.KouhoKanri.IsTable(wkKouhoData.Data.Trim) Then
+                    NowMain.AddHistory(wkKouhoData.Data.Trim)
                 End If
 
                 Select Case wkKouhoData.Type

@@ -221,7 +221,6 @@ Partial Class frmSQLResult
         DataGridViewCellStyle1.SelectionForeColor = System.Drawing.SystemColors.HighlightText
         DataGridViewCellStyle1.WrapMode = System.Windows.Forms.DataGridViewTriState.[True]
         Me.dgvJoken.RowHeadersDefaultCellStyle = DataGridViewCellStyle1
-        Me.dgvJoken.RowTemplate.Height = 21
         Me.dgvJoken.Size = New System.Drawing.Size(1247, 206)
         Me.dgvJoken.TabIndex = 1
         '
@@ -299,7 +298,6 @@ Partial Class frmSQLResult
         DataGridViewCellStyle4.SelectionForeColor = System.Drawing.SystemColors.HighlightText
         DataGridViewCellStyle4.WrapMode = System.Windows.Forms.DataGridViewTriState.[True]
         Me.dgvResult.RowHeadersDefaultCellStyle = DataGridViewCellStyle4
-        Me.dgvResult.RowTemplate.Height = 21
         Me.dgvResult.Size = New System.Drawing.Size(1247, 431)
         Me.dgvResult.TabIndex = 0
         '

@@ -271,7 +271,7 @@ Public Class frmSQLResult
         Me.Close()
     End Sub
 
-    Private Sub dgvJoken_CellClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvJoken.CellClick, dgvJoken.CellEnter, dgvResult.CellClick, dgvResult.CellEnter
+    Private Sub dgvJoken_CellClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvJoken.CellClick, dgvJoken.CellEnter, dgvResult.CellClick
         CType(sender, DataGridView).BeginEdit(True)
     End Sub
 
@@ -570,7 +570,10 @@ LP1:
         frmSQL.mnuDB.Enabled = False
         frmSQL.mnuSettei.Enabled = False
         frmSQL.Meisho = "SQLの編集"
+        ' The text is set before the editor has loaded, so TextChanged must not run yet.
+        frmSQL.EditableFlg = False
         frmSQL.rtMain.Text = Me.SQL
+        frmSQL.EditableFlg = True
         frmSQL.RedrawFlg = True
         frmSQL.ShowDialog()
         frmHelper.NowMain = My.Forms.frmMain
