@@ -516,14 +516,16 @@ Public Class clsKouhoKanri
         Call KouhoSubList.Clear()
 
         ' All Check methods follow one pattern. The fields the worker reads are set first and the
-        ' lists cleared. The worker is started, and the UI thread waits until it ends, so the call
-        ' returns with the finished lists.
+        ' lists cleared. The worker is started, and the UI thread pumps messages every 50 ms until
+        ' it ends, so the call returns with the finished lists while the window keeps repainting.
         Dim objThread As New System.Threading.Thread(New System.Threading.ThreadStart(AddressOf CheckMeireiSList))
         objThread.Start()
 
-        ' No UI event is run meanwhile: Words, KouhoListBox and the candidate lists are shared
-        ' fields and must not change until the worker ends.
+        ' DoEvents lets other UI events run meanwhile. Words, KouhoListBox and the candidate lists
+        ' are shared fields and must not change until the worker ends, so frmMain.rtMain_TextChanged
+        ' starts no second search while one runs.
         While objThread.IsAlive
+            System.Windows.Forms.Application.DoEvents()
             System.Threading.Thread.Sleep(50)
         End While
 
@@ -585,6 +587,7 @@ Public Class clsKouhoKanri
         objThread.Start()
 
         While objThread.IsAlive
+            System.Windows.Forms.Application.DoEvents()
             System.Threading.Thread.Sleep(50)
         End While
 
@@ -635,6 +638,7 @@ Public Class clsKouhoKanri
         objThread.Start()
 
         While objThread.IsAlive
+            System.Windows.Forms.Application.DoEvents()
             System.Threading.Thread.Sleep(50)
         End While
 
@@ -743,6 +747,7 @@ Public Class clsKouhoKanri
         objThread.Start()
 
         While objThread.IsAlive
+            System.Windows.Forms.Application.DoEvents()
             System.Threading.Thread.Sleep(50)
         End While
 
@@ -798,6 +803,7 @@ Public Class clsKouhoKanri
             objThread.Start()
 
             While objThread.IsAlive
+                System.Windows.Forms.Application.DoEvents()
                 System.Threading.Thread.Sleep(50)
             End While
             objThread = Nothing
@@ -809,6 +815,7 @@ Public Class clsKouhoKanri
         objThread.Start()
 
         While objThread.IsAlive
+            System.Windows.Forms.Application.DoEvents()
             System.Threading.Thread.Sleep(50)
         End While
         objThread = Nothing
@@ -1466,6 +1473,7 @@ Public Class clsKouhoKanri
         objThread.Start()
 
         While objThread.IsAlive
+            System.Windows.Forms.Application.DoEvents()
             System.Threading.Thread.Sleep(50)
         End While
 
@@ -2215,6 +2223,7 @@ Public Class clsKouhoKanri
         objThread.Start()
 
         While objThread.IsAlive
+            System.Windows.Forms.Application.DoEvents()
             System.Threading.Thread.Sleep(50)
         End While
 

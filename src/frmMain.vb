@@ -37,6 +37,8 @@ Public Class frmMain
     Public workMoji As String
 
     Public RedrawFlg As Boolean = False
+    Private SearchingFlg As Boolean = False
+    Private SearchAgainFlg As Boolean = False
     Public TitleKanri As New clsNewTitleKanri
     Public TitleData As New clsTitleData
 
@@ -490,40 +492,54 @@ Public Class frmMain
 
     ''' <summary>
     ''' Every real edit marks the text as changed and refreshes suggestions for the word before the
-    ''' caret, according to NowMode.
+    ''' caret, according to NowMode. The searches pump messages while they wait, so a TextChanged
+    ''' raised meanwhile only sets SearchAgainFlg, and the running search then looks once more at
+    ''' the word as it stands.
     ''' </summary>
     Private Sub rtMain_TextChanged(ByVal sender As Object, ByVal e As EventArgs) Handles rtMain.TextChanged
         If EditableFlg Then
             UpdateFlg = True
-            Dim strData As String = GetMoji(rtMain)
-            Select Case NowMode
-                Case 5
-                    If strData = "" Then
-                        KouhoKanri.AllFlg = True
-                    End If
-                    frmHelper.CheckMeireiS(KouhoKanri, strData)
-                Case 4
-                    If strData = "" Then
-                        KouhoKanri.AllFlg = True
-                    End If
-                    frmHelper.CheckKata(KouhoKanri, strData)
-                Case 3
-                    ' Value mode strips quotes, so a value typed inside a literal still matches
-                    ' candidates.
-                    strData = strData.Replace("'", "")
-                    frmHelper.AllFlg = True
-                    frmHelper.CheckValueMoji(KouhoKanri, strData)
-                Case Else
-                    ' Suggestion source in the default mode: columns of the pinned tables first,
-                    ' then members of the current package, then general names.
-                    If NowTableList.Count <> 0 Then
-                        frmHelper.CheckTableMoji(KouhoKanri, strData, NowTableList)
-                    ElseIf NowPackage <> "" Then
-                        frmHelper.CheckStoredMoji(KouhoKanri, strData, NowPackage)
-                    Else
-                        frmHelper.CheckMoji(KouhoKanri, strData)
-                    End If
-            End Select
+            If SearchingFlg Then
+                SearchAgainFlg = True
+                Exit Sub
+            End If
+            SearchingFlg = True
+            Try
+                Do
+                    SearchAgainFlg = False
+                    Dim strData As String = GetMoji(rtMain)
+                    Select Case NowMode
+                        Case 5
+                            If strData = "" Then
+                                KouhoKanri.AllFlg = True
+                            End If
+                            frmHelper.CheckMeireiS(KouhoKanri, strData)
+                        Case 4
+                            If strData = "" Then
+                                KouhoKanri.AllFlg = True
+                            End If
+                            frmHelper.CheckKata(KouhoKanri, strData)
+                        Case 3
+                            ' Value mode strips quotes, so a value typed inside a literal still matches
+                            ' candidates.
+                            strData = strData.Replace("'", "")
+                            frmHelper.AllFlg = True
+                            frmHelper.CheckValueMoji(KouhoKanri, strData)
+                        Case Else
+                            ' Suggestion source in the default mode: columns of the pinned tables first,
+                            ' then members of the current package, then general names.
+                            If NowTableList.Count <> 0 Then
+                                frmHelper.CheckTableMoji(KouhoKanri, strData, NowTableList)
+                            ElseIf NowPackage <> "" Then
+                                frmHelper.CheckStoredMoji(KouhoKanri, strData, NowPackage)
+                            Else
+                                frmHelper.CheckMoji(KouhoKanri, strData)
+                            End If
+                    End Select
+                Loop While SearchAgainFlg
+            Finally
+                SearchingFlg = False
+            End Try
             SetHelperPosition()
             If RedrawFlg Then
                 changeFontColors()
