@@ -560,15 +560,18 @@ Public Class frmMain
             Dim NewTitleKanri As New clsNewTitleKanri
             NewTitleKanri.Load()
             TitleKanriOld.Load()
-            ' Titles from the old store are moved to the new store once: each is marked used,
-            ' given a new file name and saved, and then the old file is deleted.
+            ' Titles from the old store are moved to the new store once: each joins the titles
+            ' already there, is marked used, given a file name no other title uses and saved, and
+            ' then the old file is deleted. A title already in the new store keeps its own data.
             If TitleKanriOld.TitleList.Count <> 0 Then
-                NewTitleKanri.TitleList = TitleKanriOld.TitleList
                 Dim intNo As Integer = 1
-                For Each strKey As String In NewTitleKanri.TitleList.Keys
-                    Dim TData As clsTitleData = NewTitleKanri.TitleList(strKey)
-                    TData.UseFlg = True
-                    TData.FileName = NewTitleKanri.MakeFileName
+                For Each strKey As String In TitleKanriOld.TitleList.Keys
+                    Dim TData As clsTitleData = TitleKanriOld.TitleList(strKey)
+                    If Not NewTitleKanri.TitleList.ContainsKey(strKey) Then
+                        TData.UseFlg = True
+                        TData.FileName = NewTitleKanri.MakeFileName
+                        NewTitleKanri.TitleList.Add(strKey, TData)
+                    End If
                     intNo = intNo + 1
                 Next
                 NewTitleKanri.Save()

@@ -346,8 +346,9 @@ Public Class frmSQLResult
                             strLikeJoken = strLikeJoken.Substring(1)
                         End If
                         ' Example: "%ab%" loses the leading % (intLike 1), then the trailing %
-                        ' (intLike 3), leaving "ab". A % inside the text is matched literally.
-                        If strLikeJoken.IndexOf("%") = strLikeJoken.Length - 1 Then
+                        ' (intLike 3), leaving "ab". A % inside the text is matched literally,
+                        ' and "%" alone leaves "" with intLike 1, which every value holds.
+                        If strLikeJoken <> "" AndAlso strLikeJoken.IndexOf("%") = strLikeJoken.Length - 1 Then
                             intLike = intLike + 2
                             strLikeJoken = strLikeJoken.Substring(0, strLikeJoken.Length - 1)
                         End If

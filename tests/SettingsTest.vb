@@ -1,5 +1,5 @@
 ''' <summary>
-''' タイトル、osh.dat、アップローダー設定、存在テーブルチェック（DB不要の処理）
+''' タイトル、osh.dat、アップローダー設定、エディタのファイル、存在テーブルチェック（DB不要の処理）
 ''' </summary>
 Public Class SettingsTest
 
@@ -96,6 +96,17 @@ Public Class SettingsTest
         Assert.Equal(New Object() {"EMPNO", "ENAME"}, objLoaded.m_ColumnList.ToArray)
         Assert.Equal(New Object() {"1", "0"}, objLoaded.m_CheckList.ToArray)
         Assert.Equal(New Object() {"EMPNO"}, objLoaded.m_KeyList.ToArray)
+    End Sub
+
+    <Fact>
+    Public Sub EditorFilesAreSavedInShiftJisWithCrLfAndOpenedBack()
+        Dim strFile As String = TempFile("edit.sql")
+        Dim strText As String = "select ENAME as 社員名" & vbLf & "from EMP"
+        clsCommon.SaveText(strFile, strText)
+
+        Dim bytFile As Byte() = IO.File.ReadAllBytes(strFile)
+        Assert.Equal(System.Text.Encoding.GetEncoding("shift_jis").GetBytes(strText.Replace(vbLf, vbCrLf)), bytFile)
+        Assert.Equal(strText, clsCommon.GetCode(bytFile).GetString(bytFile).Replace(vbCrLf, vbLf))
     End Sub
 
     <Fact>
