@@ -796,8 +796,9 @@ Public Class clsKouhoKanri
 
         Dim objThread As System.Threading.Thread
         ' Tables are searched one after another, each on its own worker that is waited for,
-        ' because all workers read the single TableName field.
-        For Each strTableTemp In i_htTableList.Values
+        ' because all workers read the single TableName field. The waits let Ctrl+0..9 change the
+        ' pinned tables, so a copy of them is walked.
+        For Each strTableTemp In New ArrayList(i_htTableList.Values)
             TableName = strTableTemp
             objThread = New System.Threading.Thread(New System.Threading.ThreadStart(AddressOf CheckColumnList))
             objThread.Start()
