@@ -67,13 +67,19 @@ Public Class clsDbDataKanri
 
             '色指定
             strReadBuff = Reader.ReadLine
-            ' An unparseable colour or a non-numeric position throws and ends the load here, so no
-            ' connection lines are read and DBList stays empty.
-            GetColor(strReadBuff)
+            ' An unparseable colour or a non-numeric position keeps the values from there on as
+            ' they were, and the connection lines are still read.
+            Try
+                GetColor(strReadBuff)
+            Catch ex As Exception
+            End Try
 
             '位置
             strReadBuff = Reader.ReadLine
-            GetPosition(strReadBuff)
+            Try
+                GetPosition(strReadBuff)
+            Catch ex As Exception
+            End Try
 
 
             Dim cnt As Integer = 0

@@ -289,10 +289,9 @@ Public Class clsKouhoKanri
             objKouhoData.Key = "spool"
             objKouhoData.Data = "spool " + NowFolder
             objKouhoData.BackCursorNum = 0
-            ' SortedList.Add throws when the key already exists. Here that exception ends the load
-            ' in the Catch and leaves the type, table, stored and column lists empty, so "spool"
-            ' must not be among the keys getMeirei adds.
-            MeireiList.Add(objKouhoData.Key, objKouhoData)
+            ' Set rather than added: SetInitialDirectory may already have put "spool" in the list
+            ' while this load runs.
+            MeireiList.Item(objKouhoData.Key) = objKouhoData
 
             StatusMessage = "型データの設定中"
 
@@ -796,9 +795,9 @@ Public Class clsKouhoKanri
 
         Dim objThread As System.Threading.Thread
         ' Tables are searched one after another, each on its own worker that is waited for,
-        ' because all workers read the single TableName field. The waits let Ctrl+0..9 change the
-        ' pinned tables, so a copy of them is walked.
-        For Each strTableTemp In New ArrayList(i_htTableList.Values)
+        ' because all workers read the single TableName field. Each table is searched once, and
+        ' as the waits let Ctrl+0..9 change the pinned tables, a copy of their names is walked.
+        For Each strTableTemp In New ArrayList(TableNameList.Keys)
             TableName = strTableTemp
             objThread = New System.Threading.Thread(New System.Threading.ThreadStart(AddressOf CheckColumnList))
             objThread.Start()

@@ -6,7 +6,9 @@ Public Class clsLog
     ''' </summary>
     ''' <remarks></remarks>
     Public Sub Open(ByRef i_strFileName As String, Optional ByVal i_bolDel As Boolean = False)
-        ' Appends by default; i_bolDel = True starts the file afresh.
+        ' Appends by default; i_bolDel = True starts the file afresh. A writer still open is
+        ' closed first, so its lines are written.
+        Close()
         Writer = New System.IO.StreamWriter(i_strFileName, Not i_bolDel)
     End Sub
 

@@ -172,7 +172,8 @@ Public Class clsNewTitleKanri
             newData.CopyData(i_objData)
             newData.OpenFlg = "1"
             newData.UseFlg = True
-            TitleList.Add(newData.Title, newData)
+            ' MakeNewTitle has already put newData in the list under its title.
+            TitleList(newData.Title) = newData
             objRet = newData
 
         End If

@@ -160,7 +160,7 @@ Public Class clsOracleEngine
         tmpData.Data = tmpData.Data & vbCrLf
         tmpData.Data = tmpData.Data & "END パッケージ名; " & vbCrLf
         tmpData.Data = tmpData.Data & "/ " & vbCrLf
-        tmpData.BackCursorNum = 28
+        tmpData.BackCursorNum = 29
         i_slMeirei.Add(tmpData.Key, tmpData)
 
         tmpData = New clsKouhoData
@@ -170,7 +170,7 @@ Public Class clsOracleEngine
         tmpData.Data = tmpData.Data & vbCrLf
         tmpData.Data = tmpData.Data & "END パッケージ名; " & vbCrLf
         tmpData.Data = tmpData.Data & "/ " & vbCrLf
-        tmpData.BackCursorNum = 28
+        tmpData.BackCursorNum = 29
         i_slMeirei.Add(tmpData.Key, tmpData)
 
     End Sub

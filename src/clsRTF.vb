@@ -63,12 +63,13 @@ Public Class clsRTF
         Dim strRet As String = ""
         Dim strPattern As String = "(\\cf0)|(\\cf1)|(\\cf2)|(\\cf3)"
         Dim strWord As String = System.Text.RegularExpressions.Regex.Replace(i_strWord, strPattern, "")
-        ' Matches only between CR, LF, tab or space, and $1/$2 put those back. Each delimiter is
-        ' consumed, so in " a a " only the first a is recoloured.
-        Dim strSearch As String = "(\r|\n|\t| )" & MakeRegString(i_strWord) & "(\r|\n|\t| )"
+        ' Matches only between CR, LF, tab or space, and $1 puts the leading one back. The trailing
+        ' one is only looked at, so in " a a " both a are recoloured.
+        Dim strSearch As String = "(\r|\n|\t| )" & MakeRegString(i_strWord) & "(?=\r|\n|\t| )"
         Dim strData As String = i_strData
 
-        strWord = "$1\cf" & i_colorPos.ToString() & strWord & "$2\cf0"
+        ' The space after each colour word ends it, so a word starting with a digit keeps it.
+        strWord = "$1\cf" & i_colorPos.ToString() & " " & strWord & "\cf0 "
         strRet = System.Text.RegularExpressions.Regex.Replace(strData, strSearch, strWord, System.Text.RegularExpressions.RegexOptions.IgnoreCase)
 
         Return strRet
@@ -78,11 +79,12 @@ Public Class clsRTF
         Dim strRet As String = ""
         Dim strPattern As String = "(\\cf0)|(\\cf1)|(\\cf2)|(\\cf3)"
         Dim strWord As String = System.Text.RegularExpressions.Regex.Replace(i_strWord, strPattern, "")
-        ' No delimiters are required here, so the word is also recoloured inside longer words.
-        Dim strSearch As String = MakeRegString(i_strWord)
+        ' No delimiters are required here, so the word is also recoloured inside longer words, but
+        ' not inside an RTF control word such as \par.
+        Dim strSearch As String = "(?<!\\[a-zA-Z]*)" & MakeRegString(i_strWord)
         Dim strData As String = i_strData
 
-        strWord = "\cf" & i_colorPos.ToString() & strWord & "\cf0"
+        strWord = "\cf" & i_colorPos.ToString() & " " & strWord & "\cf0 "
         strRet = System.Text.RegularExpressions.Regex.Replace(strData, strSearch, strWord, System.Text.RegularExpressions.RegexOptions.IgnoreCase)
 
         Return strRet
@@ -91,9 +93,8 @@ Public Class clsRTF
     Public Shared Function MakeRegString(ByRef i_strData As String) As String
         Dim strRet As String = ""
 
-        ' Only these ten characters are escaped; +, ?, ^, { and } in a word keep their pattern
-        ' meaning.
-        strRet = i_strData.Replace("\", "\\").Replace("|", "\|").Replace("(", "\(").Replace(")", "\)").Replace("[", "\[").Replace("]", "\]").Replace("$", "\$").Replace(".", "\.").Replace("/", "\/").Replace("*", "\*")
+        ' Every character with a pattern meaning is escaped, so the word is matched as it is.
+        strRet = System.Text.RegularExpressions.Regex.Escape(i_strData)
 
         Return strRet
     End Function

@@ -98,6 +98,9 @@ Public Class clsSQLExecute
     Public Sub ExecuteSQL(ByRef i_strSQL As String, ByRef i_strColumn As String)
         SQL = i_strSQL
         Column = i_strColumn
+        ' Cleared here as well, so a caller polling EndFlg at once does not see the last run's.
+        EndFlg = False
+        ErrorFlg = False
 
         ' A foreground thread, so the process stays alive until the query ends. SQL, Column and
         ' the Result fields are shared, so starting a second run before EndFlg is set overwrites
@@ -158,8 +161,9 @@ Public Class clsSQLExecute
             objCon = objDB.connectDB(User, Password, Schema, DBType)
             If objCon Is Nothing Then
                 KouhoKanri.ErrorMessage = "データベースに接続できません"
+                ErrorFlg = True
                 ' Leaves through Finally, which still sets EndFlg and, in Mode 2, sends an empty
-                ' batch and calls complete(). ErrorFlg stays False on this path.
+                ' batch and calls complete().
                 Exit Try
             End If
 
@@ -371,6 +375,8 @@ Public Class clsSQLExecute
 
         SQL = i_strSQL
         Column = i_strColumn
+        EndFlg = False
+        ErrorFlg = False
 
         Dim thExecute As New System.Threading.Thread(AddressOf ExecuteSQL_Plus)
 
@@ -538,7 +544,11 @@ Public Class clsSQLExecute
                     End If
 
                 Case Else
-
+                    ' The connection stays open for the script window, so its reader is closed
+                    ' here for every type.
+                    If objDR IsNot Nothing Then
+                        objDR.Close()
+                    End If
             End Select
 
             If blCancelFlg Then

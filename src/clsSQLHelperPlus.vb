@@ -76,11 +76,12 @@ Public Class clsSQLHelperPlus : Implements IDisposable
         End If
 
 
-        Dim fs_sql As Byte() = System.IO.File.ReadAllBytes(m_Loader.m_Filename)
-
-        Dim strAllData As String = clsCommon.GetCode(fs_sql).GetString(fs_sql)
-        MessageFlg = True
         Try
+            ' A file that cannot be read is reported like any other failure of the load.
+            Dim fs_sql As Byte() = System.IO.File.ReadAllBytes(m_Loader.m_Filename)
+
+            Dim strAllData As String = clsCommon.GetCode(fs_sql).GetString(fs_sql)
+            MessageFlg = True
 
             strAllData = strAllData.Replace(vbCrLf, vbLf)
             ' A final line break leaves an empty last element, which is counted as a skipped
@@ -120,7 +121,8 @@ Public Class clsSQLHelperPlus : Implements IDisposable
 
             ' Mode 1 empties the table before loading. This delete runs outside the per-row
             ' Try, so its failure ends the load. Mode 2 deletes each row by its key just
-            ' before inserting it.
+            ' before inserting it; with no key column it deletes nothing. A closed window
+            ' (ExecuteSQL returns -1) ends the load.
             If m_Loader.m_Mode = 1 Then
                 strSQL = "delete from " & m_Loader.m_TableName
                 If m_Loader.m_OutSQL = True Then
@@ -128,7 +130,7 @@ Public Class clsSQLHelperPlus : Implements IDisposable
                         OnSQLExecute.Invoke(strSQL, Cancel)
                     End If
                 End If
-                Call ExecuteSQL(strSQL)
+                If ExecuteSQL(strSQL) = -1 Then Exit Try
             End If
 
             ' From here MessageFlg follows m_OutSQL. It decides whether each statement is
@@ -151,14 +153,14 @@ Public Class clsSQLHelperPlus : Implements IDisposable
                         Continue For
                     End If
                     Dim strRowData() As String = strLastRow.Split(strKugiri)
-                    If m_Loader.m_Mode = 2 Then
+                    If m_Loader.m_Mode = 2 AndAlso m_Loader.m_KeyList.Count <> 0 Then
                         strSQL = MakeDeleteSQLFromKey(strRowData)
                         If MessageFlg = True Then
                             If Not OnSQLExecute Is Nothing Then
                                 OnSQLExecute.Invoke(strSQL, Cancel)
                             End If
                         End If
-                        Call ExecuteSQL(strSQL)
+                        If ExecuteSQL(strSQL) = -1 Then Exit For
                     End If
                     strSQL = strInsertColumn & MakeInsertSQLForData(strRowData)
                     If MessageFlg = True Then
@@ -166,7 +168,7 @@ Public Class clsSQLHelperPlus : Implements IDisposable
                             OnSQLExecute.Invoke(strSQL, Cancel)
                         End If
                     End If
-                    Call ExecuteSQL(strSQL)
+                    If ExecuteSQL(strSQL) = -1 Then Exit For
                     lngRegCnt += 1
                     If MessageFlg = False Then
                         If ii Mod ERROR_NUM = 9 Then
@@ -439,9 +441,9 @@ Public Class clsSQLHelperPlus : Implements IDisposable
             OnStart.Invoke()
         End If
 
-        Dim fs_sql As Byte() = System.IO.File.ReadAllBytes(m_strFileName)
-        strSQL = clsCommon.GetCode(fs_sql).GetString(fs_sql)
         Try
+            Dim fs_sql As Byte() = System.IO.File.ReadAllBytes(m_strFileName)
+            strSQL = clsCommon.GetCode(fs_sql).GetString(fs_sql)
             Dim aryData As ArrayList = Me.SplitSQL(strSQL)
 
             For Each strData As String In aryData
@@ -506,7 +508,9 @@ Public Class clsSQLHelperPlus : Implements IDisposable
             End If
             If Cancel = True Then
 
-                OnSQLException.Invoke("キャンセルされました")
+                If Not OnSQLException Is Nothing Then
+                    OnSQLException.Invoke("キャンセルされました")
+                End If
 
                 ' Return inside the Try still passes through Finally, so OnEnd fires after a
                 ' cancel as well.
@@ -561,10 +565,10 @@ Public Class clsSQLHelperPlus : Implements IDisposable
         Else
             lngPoint = lngPoint + strEnd.Length
             arySQL.Add(strTmp.Substring(0, lngPoint))
-            ' One character after the terminator is skipped. Then a "/" within the next six
-            ' characters and a "SHOW ERROR" within the following eleven are dropped, and the
-            ' remainder is split again recursively.
-            strTmp = strTmp.Substring(lngPoint + 1)
+            ' One character after the terminator is skipped, if there is one. Then a "/" within
+            ' the next six characters and a "SHOW ERROR" within the following eleven are dropped,
+            ' and the remainder is split again recursively.
+            strTmp = strTmp.Substring(Math.Min(lngPoint + 1, strTmp.Length))
             lngPoint = strTmp.IndexOf("/")
             If lngPoint >= 0 AndAlso lngPoint <= 5 Then
                 strTmp = strTmp.Substring(lngPoint + 1)
@@ -642,7 +646,9 @@ Public Class clsSQLHelperPlus : Implements IDisposable
                         OnSQLExecute.Invoke(strSQLs, Cancel)
                     End If
                     If Cancel = True Then
-                        OnSQLException.Invoke("キャンセルされました")
+                        If Not OnSQLException Is Nothing Then
+                            OnSQLException.Invoke("キャンセルされました")
+                        End If
                         Return
                     End If
 
@@ -670,7 +676,7 @@ Public Class clsSQLHelperPlus : Implements IDisposable
             ' Text left without a terminator is kept and joined to the first statement of the
             ' next ExecuteSQLs run. ExecuteSQLFile, ExecuteSQLOnly and the file load clear it.
             MemoryString = strWork
-            If strWork <> "" Then
+            If strWork <> "" AndAlso Not OnSimpleMessage Is Nothing Then
                 OnSimpleMessage.Invoke(MemoryString)
 
             End If
@@ -1025,10 +1031,10 @@ Public Class clsSQLHelperPlus : Implements IDisposable
             strTmp = strTmp & strData
         Next
         ' The tokens are joined without spaces and each marker may match anywhere in that
-        ' text. "CREATE OR REPLACE PROCEDURE" therefore matches as "CREATEORREPLACEPROCEDURE",
-        ' and so does any token that contains BEGIN.
+        ' text. "CREATE OR REPLACE PROCEDURE" therefore matches as "CREATEORREPLACEPROCEDURE".
+        ' BEGIN counts only as a token of its own, not inside a name such as BEGIN_DATE.
         For Each str As String In m_aryType
-            If strTmp.IndexOf(str) >= 0 Then
+            If strTmp.IndexOf(str) >= 0 AndAlso (str <> "BEGIN" OrElse aryRet.Contains(str)) Then
                 blnRet = True
                 Exit For
             End If

@@ -63,13 +63,13 @@ Public Class clsSQLServerEngine
 		i_slKata.Add(wKouhoData.Key, wKouhoData)
 		wKouhoData = New clsKouhoData
 		wKouhoData.Key = "numeric(指定なし)"
-		wKouhoData.Data = "NUMBRIC "
+		wKouhoData.Data = "NUMERIC "
 		wKouhoData.BackCursorNum = 0
 		wKouhoData.Type = 9
 		i_slKata.Add(wKouhoData.Key, wKouhoData)
 		wKouhoData = New clsKouhoData
 		wKouhoData.Key = "numeric(指定あり)"
-		wKouhoData.Data = "NUMBRIC(全体桁数, 小数桁数) "
+		wKouhoData.Data = "NUMERIC(全体桁数, 小数桁数) "
 		' Counting 12 characters back from the end of Data lands just after the opening
 		' parenthesis, on the first placeholder.
 		wKouhoData.BackCursorNum = 12

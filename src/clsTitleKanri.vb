@@ -41,8 +41,8 @@ Public Class clsTitleKanri
             TitleList.Clear()
 
             l_sr = New IO.StreamReader(i_strFile, System.Text.Encoding.GetEncoding("shift_jis"))
-            ' Each record is three lines in the order title, favourites, history. A duplicate
-            ' title makes Add throw and ends the load early.
+            ' Each record is three lines in the order title, favourites, history. A repeated
+            ' title takes the later record's data, and the records after it are still read.
             While l_sr.Peek() > -1
 
                 'タイトル情報読み込み
@@ -59,7 +59,7 @@ Public Class clsTitleKanri
                 l_objData.LoadHistoryList(l_strData)
 
                 'ハッシュに追加
-                TitleList.Add(l_objData.Title, l_objData)
+                TitleList(l_objData.Title) = l_objData
 
         End While
 

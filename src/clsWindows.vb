@@ -69,7 +69,7 @@ Public Class clsWindows
             ' The size differs between 32- and 64-bit processes because hwnd is pointer-sized.
             pFInfo.cbSize = System.Convert.ToUInt32(Marshal.SizeOf(pFInfo))
             pFInfo.hwnd = i_wHnd
-            pFInfo.dwFlags = FLASHW_ALL OrElse FLASHW_TIMERNOFG
+            pFInfo.dwFlags = FLASHW_ALL Or FLASHW_TIMERNOFG
             ' Five flashes. A dwTimeout of 0 uses the system cursor blink rate.
             pFInfo.uCount = 5
             pFInfo.dwTimeout = 0

@@ -408,7 +408,7 @@ Public Class frmLoader
             Dim sStr As String = CType(clbColumn.Items(w_iCurrent), String)
 
             ' A column already in the key list is not added twice.
-            If lbKeyList.FindString(sStr) = -1 Then
+            If lbKeyList.FindStringExact(sStr) = -1 Then
                 lbKeyList.Items.Add(sStr)
             End If
         End If
@@ -438,5 +438,7 @@ Public Class frmLoader
         CheckFlg = False
         SetColumnList(cbTableName.Text)
         SetAllCheck()
+        ' As on a table change, this automatic check-all is no edit.
+        EditFlg = False
     End Sub
 End Class

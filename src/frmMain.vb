@@ -366,10 +366,15 @@ Public Class frmMain
         ' The directory is stored with a trailing "\" for later file dialogs and for KouhoKanri.
         DBDataKanri.InitialDirectory = System.IO.Path.GetDirectoryName(i_strFileName) & "\"
         KouhoKanri.SetInitialDirectory(DBDataKanri.InitialDirectory)
-        ' Decoded as the script window decodes a file; the editor keeps LF line ends.
-        Dim bytFile As Byte() = System.IO.File.ReadAllBytes(i_strFileName)
-        rtMain.Text = clsCommon.GetCode(bytFile).GetString(bytFile).Replace(vbCrLf, vbLf)
-        changeFontColors()
+        ' Decoded as the script window decodes a file; the editor keeps LF line ends. A file that
+        ' cannot be read leaves the text as it was.
+        Try
+            Dim bytFile As Byte() = System.IO.File.ReadAllBytes(i_strFileName)
+            rtMain.Text = clsCommon.GetCode(bytFile).GetString(bytFile).Replace(vbCrLf, vbLf)
+            changeFontColors()
+        Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Critical, "読み込み")
+        End Try
         EditableFlg = True
         Application.DoEvents()
         UpdateFlg = False

@@ -23,11 +23,12 @@ Public Class frmReplace
 
         frmMain.EditableFlg = False
         If frmMain.FindSelect(moto, NowPos) <> -1 Then
+            NowPos = frmMain.rtMain.SelectionStart + saki.Length
             frmMain.rtMain.SelectedText = saki
             frmMain.changeFontColors()
         End If
         frmMain.EditableFlg = True
-        ' Selects the next match from the same start, ready for another click.
+        ' Selects the next match after the replaced text, ready for another click.
         frmMain.FindSelect(moto, NowPos)
 
         frmMain.rtMain.Focus()
@@ -36,7 +37,8 @@ Public Class frmReplace
     Private Sub btAllOkikae_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btAllOkikae.Click
         Dim moto As String = tbMoto.Text
         Dim saki As String = tbSaki.Text
-        Dim NowPos As Integer = frmMain.rtMain.SelectionStart
+        ' From the start of the text, wherever the caret is.
+        Dim NowPos As Integer = 0
         frmMain.EditableFlg = False
 
         While NowPos <> -1

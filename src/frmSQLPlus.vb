@@ -60,8 +60,9 @@ Public Class frmSQLPlus
     End Sub
     Private Sub OnSQLException(ByRef i_strMessage As String)
         m_ErrorMessage = i_strMessage
-        ' The message is shown in the status label by tmMessage_Tick, not here.
-        tmMessage.Enabled = True
+        ' The message is shown in the status label by tmMessage_Tick, not here. The timer is
+        ' started on the form's thread, as this is called from the worker.
+        Me.Invoke(New VoidDelegate(AddressOf tmMessage.Start))
     End Sub
     '単なるメッセージ
     Private Sub OnSimpleMessage(ByRef i_strMessage As String)

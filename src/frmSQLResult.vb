@@ -354,22 +354,23 @@ Public Class frmSQLResult
                         End If
 
                         ' Case 2 (trailing % only) requires the value to start with the text.
-                        ' Cases 0, 1 and 3 accept it anywhere in the value.
+                        ' Cases 0, 1 and 3 accept it anywhere in the value. Values are compared
+                        ' as text, a null as "".
                         Select Case intLike
                             Case 1
-                                If ht.Item(column).IndexOf(strLikeJoken) < 0 Then
+                                If CStr(ht.Item(column) & "").IndexOf(strLikeJoken) < 0 Then
                                     blFlg = False
                                     ' The first failing Like condition drops the row without
                                     ' checking the rest.
                                     GoTo LP1
                                 End If
                             Case 2
-                                If ht.Item(column).IndexOf(strLikeJoken) <> 0 Then
+                                If CStr(ht.Item(column) & "").IndexOf(strLikeJoken) <> 0 Then
                                     blFlg = False
                                     GoTo LP1
                                 End If
                             Case 0, 3
-                                If ht.Item(column).IndexOf(strLikeJoken) = -1 Then
+                                If CStr(ht.Item(column) & "").IndexOf(strLikeJoken) = -1 Then
                                     blFlg = False
                                     GoTo LP1
                                 End If

@@ -53,6 +53,16 @@ Public Class CandidateTest
     End Sub
 
     <Fact>
+    Public Sub AFolderSetWhileTheListsLoadLeavesTheLoadWhole()
+        Dim objKouho As New clsKouhoKanri(MakeDb("spool", 1), "/work/")
+        ' a file opened at once sets the folder while the lists load
+        objKouho.SetInitialDirectory("/tmp/sql/")
+        WaitFor(Function() objKouho.CompleteFlg)
+        Assert.Equal("", objKouho.ErrorMessage)
+        Assert.True(objKouho.IsTable("EMP"))
+    End Sub
+
+    <Fact>
     Public Sub MissingDatabaseEndsTheLoadWithAnError()
         Dim objData As New clsDbData
         objData.UserID = "scott"

@@ -62,6 +62,15 @@ Public Class EditorTest
         ' The next match is selected for the next click.
         Assert.Equal(22, rt.SelectionStart)
         Assert.Equal(3, rt.SelectionLength)
+
+        ' a replacement holding the searched text goes on to the next match
+        objMain.EditableFlg = False
+        rt.Text = "emp emp"
+        rt.Select(0, 0)
+        objReplace.Controls.Find("tbSaki", True)(0).Text = "emp2"
+        CType(objReplace.Controls.Find("btOkikae", True)(0), Button).PerformClick()
+        CType(objReplace.Controls.Find("btOkikae", True)(0), Button).PerformClick()
+        Assert.Equal("emp2 emp2", rt.Text)
         objReplace.Close()
     End Sub
 End Class

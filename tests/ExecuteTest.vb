@@ -11,6 +11,11 @@ Public Class ExecuteTest
         Assert.False(objExec.ErrorFlg)
         Assert.Equal(New String() {"番号" & vbTab & "名前", "7369" & vbTab & "SMITH", "7521" & vbTab & "WARD"},
                      objExec.ResultData.Split(New String() {vbCrLf, vbLf}, StringSplitOptions.RemoveEmptyEntries))
+
+        ' run again, EndFlg waits for the new result
+        objExec.ExecuteSQL("select DNAME from DEPT where DEPTNO = 10", "")
+        WaitFor(Function() objExec.EndFlg)
+        Assert.Equal(New String() {"DNAME", "ACCOUNTING"}, objExec.ResultData.Split(New String() {vbCrLf, vbLf}, StringSplitOptions.RemoveEmptyEntries))
     End Sub
 
     <Fact>

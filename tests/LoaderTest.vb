@@ -7,7 +7,7 @@ Public Class LoaderTest
         Dim objKouho As New clsKouhoKanri(i_objData)
         WaitFor(Function() objKouho.CompleteFlg)
         Dim strFile As String = IO.Path.Combine(DataFolder, i_strFileName)
-        IO.File.WriteAllText(strFile, i_strText)
+        If i_strText IsNot Nothing Then IO.File.WriteAllText(strFile, i_strText)
         Dim objLoader As New clsSQLLoader
         objLoader.CheckFileName(strFile)
         objLoader.m_ColumnInfoList = objKouho.GetColumnList(objLoader.m_TableName)
@@ -51,6 +51,26 @@ Public Class LoaderTest
         Dim aryMessage As List(Of String) = Upload(objData, "DEPT@COMMA@Y@DELADD@Y.csv", "DNAME,DEPTNO" & vbLf & "LAB,20" & vbLf & "SALES,30" & vbLf)
         Assert.Contains(aryMessage, Function(s) s.Contains("delete from DEPT") AndAlso s.Contains("where DEPTNO = 20"))
         Assert.Equal("10|ACCOUNTING;20|LAB;30|SALES;", Query(objData, "select DEPTNO || '|' || DNAME || ';' from DEPT order by DEPTNO").Split(New Char() {vbLf}, 2)(1).Replace(vbLf, ""))
+
+        ' a file without the key column deletes nothing
+        Upload(objData, "EMP@COMMA@Y@DELADD@N.csv", "ENAME,DEPTNO" & vbLf & "KING,10" & vbLf & "FORD,20" & vbLf)
+        Assert.Contains("|5|", "|" & Query(objData, "select count(*) from EMP").Replace(vbLf, "|"))
+    End Sub
+
+    <Fact>
+    Public Sub KeyColumnsAreAddedOnceEach()
+        Dim objForm As New frmLoader
+        Dim clbColumn As CheckedListBox = objForm.Controls.Find("clbColumn", True)(0)
+        Dim lbKeyList As ListBox = objForm.Controls.Find("lbKeyList", True)(0)
+        Dim btRight As Button = objForm.Controls.Find("btRight", True)(0)
+        objForm.Show()
+        clbColumn.Items.AddRange(New Object() {"DEPTNO_OLD", "DEPTNO"})
+        For Each intIndex As Integer In New Integer() {0, 1, 1}
+            clbColumn.SelectedIndex = intIndex
+            btRight.PerformClick()
+        Next
+        Assert.Equal(New Object() {"DEPTNO_OLD", "DEPTNO"}, lbKeyList.Items.Cast(Of Object).ToArray)
+        objForm.Close()
     End Sub
 
     <Fact>
@@ -65,5 +85,9 @@ Public Class LoaderTest
         Assert.Contains("規定数以上の登録失敗が起きましたので、終了します。", aryMessage)
         Assert.Equal(11, aryMessage.Where(Function(s) s.Contains("数値ではありません")).Count)
         Assert.DoesNotContain("LAST", Query(objData, "select DNAME from DEPT"))
+
+        ' a file gone before the load starts is reported, and the load ends
+        aryMessage = Upload(objData, "DEPT@COMMA@Y@APPEND@N.gone", Nothing)
+        Assert.Contains(aryMessage, Function(s) s.Contains("DEPT@COMMA@Y@APPEND@N.gone"))
     End Sub
 End Class

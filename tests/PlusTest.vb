@@ -56,6 +56,15 @@ Public Class PlusTest
         IO.File.WriteAllText(strFile, "insert into dept values (91, 'drop1');" & vbCrLf & "commit;" & vbCrLf)
         Using objPlus As clsSQLHelperPlus = NewPlus(objData)
             Run(Sub() objPlus.ExecuteSQLFile(strFile))
+
+            ' a procedure that ends the file with its terminator
+            IO.File.WriteAllText(strFile, "CREATE OR REPLACE PROCEDURE P_DROP IS BEGIN NULL; END P_DROP;")
+            Run(Sub() objPlus.ExecuteSQLFile(strFile))
+            Assert.Contains("正常に実行しました。" & vbCrLf, m_aryMessage)
+
+            ' a file that is gone is reported
+            Run(Sub() objPlus.ExecuteSQLFile(strFile & ".gone"))
+            Assert.Contains(m_aryMessage, Function(s) s.Contains("drop.sql.gone"))
         End Using
         Assert.Contains(vbLf & "drop1", Query(objData, "select DNAME from DEPT where DEPTNO = 91"))
     End Sub
@@ -81,6 +90,10 @@ Public Class PlusTest
 
             Run(Sub() objPlus.ExecuteSQLs("CREATE OR REPLACE PACKAGE PKG_NEW AS" & vbCrLf & "  FUNCTION CNT RETURN NUMBER;" & vbCrLf & "END PKG_NEW;" & vbCrLf))
             Assert.Equal(New String() {"正常に実行しました。" & vbCrLf}, m_aryMessage.ToArray)
+
+            ' a name holding BEGIN makes no block of the statements
+            Run(Sub() objPlus.ExecuteSQLs("create table T_WORK (BEGIN_DATE TEXT);" & vbCrLf & "insert into T_WORK values ('2020');" & vbCrLf))
+            Assert.Equal(New String() {"テーブルが作成されました。", "1件追加しました。"}, m_aryMessage.ToArray)
 
             Run(Sub() objPlus.ExecuteSQLs("commit;"))
         End Using

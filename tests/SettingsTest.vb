@@ -39,6 +39,23 @@ Public Class SettingsTest
 
         objKanri.RemoveTitle(New clsNewTitleKanri().IsTitle("test"), True)
         Assert.Equal(1, New clsNewTitleKanri().MakeTitleList.Count)
+
+        ' a title set by its data that is not there yet is made
+        Dim objNew As New clsTitleData
+        objNew.Title = "prod"
+        objNew.User = "sa"
+        Assert.Equal("data02.cfg", New clsNewTitleKanri().SetTitle(objNew).FileName)
+        Assert.Equal("【使用中】sa@ prod", New clsNewTitleKanri().IsTitle("prod").GetTitle)
+    End Sub
+
+    <Fact>
+    Public Sub OldTitleListIsReadPastARepeatedTitle()
+        Dim strFile As String = TempFile("title.lst")
+        IO.File.WriteAllLines(strFile, New String() {"dev<#KUGIRI#>0<#KUGIRI#>scott", "", "", "dev<#KUGIRI#>0<#KUGIRI#>adams", "", "", "qa<#KUGIRI#>0<#KUGIRI#>sa", "", ""})
+        Dim objOld As New clsTitleKanri
+        objOld.Load(strFile)
+        Assert.Equal(2, objOld.TitleList.Count)
+        Assert.Equal("sa", CType(objOld.TitleList("qa"), clsTitleData).User)
     End Sub
 
     <Fact>
@@ -68,6 +85,15 @@ Public Class SettingsTest
         Assert.Equal("/work/sql\", objLoaded.InitialDirectory)
         Assert.Equal(New Object() {"sa@srv@db"}, objLoaded.MakeDBList.ToArray)
         Assert.Equal("pw", objLoaded.MatchData("sa@srv@db").Password)
+
+        ' a colour line that cannot be read loses no saved connection
+        Dim aryLine() As String = IO.File.ReadAllLines(strFile)
+        aryLine(2) = "nosuchcolour<#KUGIRI#>"
+        IO.File.WriteAllLines(strFile, aryLine)
+        objLoaded = New clsDbDataKanri
+        objLoaded.Load(strFile)
+        Assert.Equal(New Object() {"sa@srv@db"}, objLoaded.MakeDBList.ToArray)
+        Assert.Equal(900, objLoaded.Width)
     End Sub
 
     <Fact>
