@@ -282,8 +282,8 @@ Public Class clsBaseEngine
         End Try
     End Sub
 
-    Protected Overridable Function geColumnSQL() As String
-        geColumnSQL = ""
+    Protected Overridable Function getColumnSQL() As String
+        getColumnSQL = ""
     End Function
     '片候補の内容を取得
     Public Overridable Sub getColumn(ByRef i_slColumn As SortedList, ByRef i_strMessage As String)
@@ -295,7 +295,7 @@ Public Class clsBaseEngine
             Dim strBigList As ArrayList
             Dim strSql As String
 
-            strSql = geColumnSQL()
+            strSql = getColumnSQL()
             drTable = getDBReader(strSql)
 
             i_slColumn.Clear()
@@ -350,8 +350,8 @@ Public Class clsBaseEngine
         End Try
     End Sub
 
-    Protected Overridable Function geFunctionSQL() As String
-        geFunctionSQL = ""
+    Protected Overridable Function getFunctionSQL() As String
+        getFunctionSQL = ""
     End Function
     '片候補の内容を取得
     Public Overridable Sub getFunction(ByRef i_slFunction As SortedList)
@@ -363,7 +363,7 @@ Public Class clsBaseEngine
             Dim strBigList As ArrayList
             Dim strSql As String
 
-            strSql = geFunctionSQL()
+            strSql = getFunctionSQL()
             drTable = getDBReader(strSql)
 
             i_slFunction.Clear()

@@ -209,7 +209,7 @@ Public Class clsOracleEngine
     ''' NULL for both COLUMN_JNAME and DSIZE, and DSIZE is the byte length under the database
     ''' character set.
     ''' </summary>
-    Protected Overrides Function geColumnSQL() As String
+    Protected Overrides Function getColumnSQL() As String
 
         Dim strSQLData As String
         ' The (+) outer join keeps columns outside a primary key, with C_KEY NULL. B.* is what
@@ -260,7 +260,7 @@ Public Class clsOracleEngine
     ''' Standalone procedures and functions have a NULL PROCEDURE_NAME in USER_PROCEDURES, so only
     ''' subprograms inside packages and types are returned.
     ''' </summary>
-    Protected Overrides Function geFunctionSQL() As String
+    Protected Overrides Function getFunctionSQL() As String
 
         Dim strSQLData As String
         strSQLData = "" _

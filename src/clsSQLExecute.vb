@@ -41,7 +41,7 @@ Public Class clsSQLExecute
     Public OnColumn As OnSQLCompleteT = Nothing
     Public OnSQLComplete As OnSQLCompleteT = Nothing
     Public OnSQLAllComplete As OnSQLCompleteT = Nothing
-    Public OnComplete As OnSQAllLCompleteT = Nothing
+    Public OnComplete As OnSQLAllCompleteT = Nothing
 
     ''' <summary>
     ''' Callers check i_blCancelFlg after this returns to decide whether to stop reading.

@@ -187,7 +187,7 @@ Public Class clsSQLServerEngine
 	''' </summary>
 	''' <returns></returns>
 	''' <remarks></remarks>
-	Protected Overrides Function geColumnSQL() As String
+	Protected Overrides Function getColumnSQL() As String
 		Dim wSQL As String
 		wSQL = ""
 		' COLUMN_JNAME and DSIZE are fixed placeholders. Through the left join, C_KEY is 'P' for
@@ -223,7 +223,7 @@ Public Class clsSQLServerEngine
 		Return wSQL
 	End Function
 
-    Protected Overrides Function geFunctionSQL() As String
+    Protected Overrides Function getFunctionSQL() As String
         Dim wSQL As String
         wSQL = ""
         wSQL = wSQL & " select " & _
@@ -262,8 +262,8 @@ Public Class clsSQLServerEngine
 		wKouhoData = New clsKouhoData
 		wKouhoData.Type = 10
 
-		WKouhoData.Key = "IF文(ELSE IF付)"
-		WKouhoData.Data = "IF 変数名 = 値 THEN " & vbCrLf & _
+		wKouhoData.Key = "IF文(ELSE IF付)"
+		wKouhoData.Data = "IF 変数名 = 値 THEN " & vbCrLf & _
 		vbTab & "　式;" & vbCrLf & _
 		"ELSE IF 変数名 = 値 THEN " & vbCrLf & _
 		vbTab & "式;" & vbCrLf & _
@@ -271,8 +271,8 @@ Public Class clsSQLServerEngine
 		vbTab & "式;" & vbCrLf & _
 		"END IF;" & vbCrLf & _
 		""
-		WKouhoData.BackCursorNum = 63
-		i_slMeireiS.Add(wKouhoData.Key, WKouhoData)
+		wKouhoData.BackCursorNum = 63
+		i_slMeireiS.Add(wKouhoData.Key, wKouhoData)
 	End Sub
 
 End Class

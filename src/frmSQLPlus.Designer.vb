@@ -26,7 +26,7 @@ Partial Class frmSQLPlus
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(frmSQLPlus))
         Me.Panel1 = New System.Windows.Forms.Panel()
         Me.StatusStrip1 = New System.Windows.Forms.StatusStrip()
-        Me.ssSchima = New System.Windows.Forms.ToolStripStatusLabel()
+        Me.ssSchema = New System.Windows.Forms.ToolStripStatusLabel()
         Me.ssErrorMessage = New System.Windows.Forms.ToolStripStatusLabel()
         Me.Splitter2 = New System.Windows.Forms.Splitter()
         Me.btPaste = New System.Windows.Forms.Button()
@@ -75,18 +75,18 @@ Partial Class frmSQLPlus
         'StatusStrip1
         '
         Me.StatusStrip1.ImageScalingSize = New System.Drawing.Size(20, 20)
-        Me.StatusStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ssSchima, Me.ssErrorMessage})
+        Me.StatusStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ssSchema, Me.ssErrorMessage})
         Me.StatusStrip1.Location = New System.Drawing.Point(0, 75)
         Me.StatusStrip1.Name = "StatusStrip1"
         Me.StatusStrip1.Size = New System.Drawing.Size(716, 25)
         Me.StatusStrip1.TabIndex = 3
         Me.StatusStrip1.Text = "StatusStrip1"
         '
-        'ssSchima
+        'ssSchema
         '
-        Me.ssSchima.Name = "ssSchima"
-        Me.ssSchima.Size = New System.Drawing.Size(152, 20)
-        Me.ssSchima.Text = "ToolStripStatusLabel1"
+        Me.ssSchema.Name = "ssSchema"
+        Me.ssSchema.Size = New System.Drawing.Size(152, 20)
+        Me.ssSchema.Text = "ToolStripStatusLabel1"
         '
         'ssErrorMessage
         '
@@ -301,7 +301,7 @@ Partial Class frmSQLPlus
     Friend WithEvents rtbInput As System.Windows.Forms.RichTextBox
     Friend WithEvents Splitter1 As System.Windows.Forms.Splitter
     Friend WithEvents StatusStrip1 As System.Windows.Forms.StatusStrip
-    Friend WithEvents ssSchima As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents ssSchema As System.Windows.Forms.ToolStripStatusLabel
     Friend WithEvents ssErrorMessage As System.Windows.Forms.ToolStripStatusLabel
     Friend WithEvents ToolStrip1 As System.Windows.Forms.ToolStrip
     Friend WithEvents Panel2 As System.Windows.Forms.Panel

@@ -68,9 +68,9 @@ Public Class frmSQLPlus
     Private Sub OnSimpleMessage(ByRef i_strMessage As String)
         Dim arrObj(0) As Object
         Dim strPrompt As String
-        ' The prompt is the target shown in ssSchima, then a space, then the time in yyyy/MM/dd
+        ' The prompt is the target shown in ssSchema, then a space, then the time in yyyy/MM/dd
         ' HH:mm:ss format followed by ">".
-        strPrompt = ssSchima.Text & " " & Now.ToString("yyyy/MM/dd HH:mm:ss>")
+        strPrompt = ssSchema.Text & " " & Now.ToString("yyyy/MM/dd HH:mm:ss>")
         If Me.Visible = False Then
             rtbMain.Focus()
             rtbMain.AppendText(i_strMessage & vbCrLf)
@@ -142,11 +142,11 @@ Public Class frmSQLPlus
         Dim AssemblyName As System.Reflection.AssemblyName = CurrentAssembly.GetName()
         Dim AssemblyVersion As System.Version = AssemblyName.Version
         rtbMain.Text = "SQL HelperS Plus 2020-" & " Ver" & AssemblyVersion.ToString & vbCrLf
-        ssSchima.Text = i_objDBData.UserID & "@" & i_objDBData.Schema
+        ssSchema.Text = i_objDBData.UserID & "@" & i_objDBData.Schema
         '----------------------------------------------------
         'ファイル名の生成
         '----------------------------------------------------
-        m_FileName = ssSchima.Text.Replace("@", "_")
+        m_FileName = ssSchema.Text.Replace("@", "_")
         m_FileName = m_FileName.Replace("/", "_")
         m_FileName = m_FileName.Replace("\", "_")
         m_FileName = Application.StartupPath & "\" & SQL_FOLDER & "\" & m_FileName & "_" & Now.ToString("yyyyMMddHHmmss") & ".txt"

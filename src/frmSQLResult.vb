@@ -492,7 +492,7 @@ LP1:
         SQLExec.OnColumn = New OnSQLCompleteT(AddressOf Me.OnColumn)
         SQLExec.OnSQLComplete = New OnSQLCompleteT(AddressOf Me.ShowExecutes)
         SQLExec.OnSQLAllComplete = New OnSQLCompleteT(AddressOf Me.ShowAllDatas)
-        SQLExec.OnComplete = New OnSQAllLCompleteT(AddressOf Me.Complete)
+        SQLExec.OnComplete = New OnSQLAllCompleteT(AddressOf Me.Complete)
         SQLExec.ExecuteSQL(strSQL, Me.Comment)
 
         Me.CompleteFlg = True

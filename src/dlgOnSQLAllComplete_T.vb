@@ -1,4 +1,4 @@
 ''' <summary>
 ''' Takes no arguments, so a handler receives no data or status through this signature.
 ''' </summary>
-Public Delegate Sub OnSQAllLCompleteT()
+Public Delegate Sub OnSQLAllCompleteT()
