@@ -1591,14 +1591,14 @@ Public Class clsKouhoKanri
                 strvalue += vbCrLf + "," + vbTab
             End If
 
-            ' DataType 0 to 2 gets '', 3 gets no value, and 4 gets SYSDATE. Any other type gets no
+            ' Character types get '', eNum gets no value, and eDate gets SYSDATE. Any other type gets no
             ' text but still its separating comma and line break.
             Select Case objData.DataType
-                Case 0, 1, 2
+                Case clsKouhoData.enumDataType.eNVarChar, clsKouhoData.enumDataType.eVarChar, clsKouhoData.enumDataType.eChar
                     strvalue = strvalue + "''" + "   -- " + objData.Data
-                Case 3
+                Case clsKouhoData.enumDataType.eNum
                     strvalue = strvalue + "" + "   -- " + objData.Data
-                Case 4
+                Case clsKouhoData.enumDataType.eDate
                     strvalue = strvalue + "SYSDATE" + "   -- " + objData.Data
                 Case Else
 
@@ -1631,11 +1631,11 @@ Public Class clsKouhoKanri
             strinsert = strinsert + objData.Data
 
             Select Case objData.DataType
-                Case 0, 1, 2
+                Case clsKouhoData.enumDataType.eNVarChar, clsKouhoData.enumDataType.eVarChar, clsKouhoData.enumDataType.eChar
                     strvalue = strvalue + "''" + "   -- " + objData.Data
-                Case 3
+                Case clsKouhoData.enumDataType.eNum
                     strvalue = strvalue + "" + "   -- " + objData.Data
-                Case 4
+                Case clsKouhoData.enumDataType.eDate
                     strvalue = strvalue + "SYSDATE" + "   -- " + objData.Data
                 Case Else
 
@@ -1693,11 +1693,11 @@ Public Class clsKouhoKanri
 
 
             Select Case objData.DataType
-                Case 0, 1, 2
+                Case clsKouhoData.enumDataType.eNVarChar, clsKouhoData.enumDataType.eVarChar, clsKouhoData.enumDataType.eChar
                     strSet = strSet + objData.Data + " = " + "''" + "   -- " + objData.Data
-                Case 3
+                Case clsKouhoData.enumDataType.eNum
                     strSet = strSet + objData.Data + " = " + "" + "   -- " + objData.Data
-                Case 4
+                Case clsKouhoData.enumDataType.eDate
                     strSet = strSet + objData.Data + " = " + "SYSDATE" + "   -- " + objData.Data
                 Case Else
 
@@ -1737,11 +1737,11 @@ Public Class clsKouhoKanri
                     End If
 
                     Select Case objData.DataType
-                        Case 0, 1, 2
+                        Case clsKouhoData.enumDataType.eNVarChar, clsKouhoData.enumDataType.eVarChar, clsKouhoData.enumDataType.eChar
                             strWhere = strWhere + objData.Data + " = " + "''" + "   -- " + objData.Data
-                        Case 3
+                        Case clsKouhoData.enumDataType.eNum
                             strWhere = strWhere + objData.Data + " = " + "" + "   -- " + objData.Data
-                        Case 4
+                        Case clsKouhoData.enumDataType.eDate
                             strWhere = strWhere + objData.Data + " = " + "SYSDATE" + "   -- " + objData.Data
 
                     End Select
@@ -1878,11 +1878,11 @@ Public Class clsKouhoKanri
                         strWhere = strWhere + objData1.Key + "."
 
                         Select Case objData1.DataType
-                            Case 0, 1, 2
+                            Case clsKouhoData.enumDataType.eNVarChar, clsKouhoData.enumDataType.eVarChar, clsKouhoData.enumDataType.eChar
                                 strWhere = strWhere + objData1.Data + " = " + "''" + "   -- " + objData1.Data
-                            Case 3
+                            Case clsKouhoData.enumDataType.eNum
                                 strWhere = strWhere + objData1.Data + " = " + "" + "   -- " + objData1.Data
-                            Case 4
+                            Case clsKouhoData.enumDataType.eDate
                                 strWhere = strWhere + objData1.Data + " = " + "SYSDATE" + "   -- " + objData1.Data
                         End Select
                     End If
@@ -1982,14 +1982,14 @@ Public Class clsKouhoKanri
                     End If
                     intNext += 1
                     Select Case objData1.DataType
-                        Case 0, 1, 2
+                        Case clsKouhoData.enumDataType.eNVarChar, clsKouhoData.enumDataType.eVarChar, clsKouhoData.enumDataType.eChar
                             ' NVL turns NULL on both sides into the same fixed value before
                             ' comparing. NULL = NULL is not true in SQL, so without it two empty
                             ' cells would be reported as different.
                             strSelectKouho1 = strSelectKouho1 + " nvl(A." + objData1.Data + ", '@') = nvl(B." + objData.Data + ", '@')"
-                        Case 3
+                        Case clsKouhoData.enumDataType.eNum
                             strSelectKouho1 = strSelectKouho1 + " nvl(A." + objData1.Data + ", -1) = nvl(B." + objData.Data + ", -1)"
-                        Case 4
+                        Case clsKouhoData.enumDataType.eDate
                             strSelectKouho1 = strSelectKouho1 + " nvl(A." + objData1.Data + ", SYSDATE) = nvl(B." + objData.Data + ", SYSDATE)"
                     End Select
 
@@ -2002,19 +2002,19 @@ Public Class clsKouhoKanri
                     End If
                     intNext += 1
                     Select Case objData1.DataType
-                        Case 0, 1, 2
+                        Case clsKouhoData.enumDataType.eNVarChar, clsKouhoData.enumDataType.eVarChar, clsKouhoData.enumDataType.eChar
                             ' Only the differences-only form collects the "<>" conditions. They
                             ' are joined with "or", so a row qualifies when any shared column
                             ' differs.
                             If Not i_blAllFlg Then
                                 strAndKouho = strAndKouho + " nvl(A." + objData1.Data + ", '@') <> nvl(B." + objData.Data + ", '@')"
                             End If
-                        Case 3
+                        Case clsKouhoData.enumDataType.eNum
                             If Not i_blAllFlg Then
                                 strAndKouho = strAndKouho + " nvl(A." + objData1.Data + ", -1) <> nvl(B." + objData.Data + ", -1)"
                             End If
 
-                        Case 4
+                        Case clsKouhoData.enumDataType.eDate
                             If Not i_blAllFlg Then
                                 strAndKouho = strAndKouho + " nvl(A." + objData1.Data + ", SYSDATE) <> nvl(B." + objData.Data + ", SYSDATE)"
                             End If
@@ -2294,7 +2294,7 @@ Public Class clsKouhoKanri
             objTData = CType(TableList.Item(i_strMotoTable), clsKouhoData)
             Dim objKouhoData As clsKouhoData
             objKouhoData = New clsKouhoData
-            objKouhoData.Type = 1
+            objKouhoData.Type = enumKouhoType.K_TYPE_TABLE
             objKouhoData.Key = i_strSakiTable
             objKouhoData.Data = i_strSakiTable + " "
             objKouhoData.BackCursorNum = 0
@@ -2316,7 +2316,7 @@ Public Class clsKouhoKanri
                 ' leave the source table's list as it was.
                 For Each objData As clsKouhoData In alColumn
                     objKouhoData = New clsKouhoData
-                    objKouhoData.Type = 3
+                    objKouhoData.Type = enumKouhoType.K_TYPE_COLUMN
                     objKouhoData.Key = i_strSakiTable
                     objKouhoData.Data = objData.Data
                     objData.MakeJDataList(objKouhoData.JData)

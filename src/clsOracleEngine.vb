@@ -17,7 +17,7 @@ Public Class clsOracleEngine
         tmpData.Key = "varchar2(指定なし)"
         tmpData.Data = "VARCHAR2 "
         tmpData.BackCursorNum = 0
-        tmpData.Type = 9
+        tmpData.Type = enumKouhoType.K_TYPE_SYSTEM
         i_slKata.Add(tmpData.Key, tmpData)
 
         tmpData = New clsKouhoData
@@ -26,28 +26,28 @@ Public Class clsOracleEngine
         ' 12, leaving the caret just after "(".
         tmpData.Data = "VARCHAR2(バイト数1～4000) "
         tmpData.BackCursorNum = 12
-        tmpData.Type = 9
+        tmpData.Type = enumKouhoType.K_TYPE_SYSTEM
         i_slKata.Add(tmpData.Key, tmpData)
 
         tmpData = New clsKouhoData
         tmpData.Key = "nvarchar2(指定なし)"
         tmpData.Data = "NVARCHAR2 "
         tmpData.BackCursorNum = 0
-        tmpData.Type = 9
+        tmpData.Type = enumKouhoType.K_TYPE_SYSTEM
         i_slKata.Add(tmpData.Key, tmpData)
 
         tmpData = New clsKouhoData
         tmpData.Key = "nvarchar2(指定あり)"
         tmpData.Data = "NVARCHAR2(文字数) "
         tmpData.BackCursorNum = 5
-        tmpData.Type = 9
+        tmpData.Type = enumKouhoType.K_TYPE_SYSTEM
         i_slKata.Add(tmpData.Key, tmpData)
 
         tmpData = New clsKouhoData
         tmpData.Key = "number(指定なし)"
         tmpData.Data = "NUMBER "
         tmpData.BackCursorNum = 0
-        tmpData.Type = 9
+        tmpData.Type = enumKouhoType.K_TYPE_SYSTEM
         i_slKata.Add(tmpData.Key, tmpData)
 
         tmpData = New clsKouhoData
@@ -55,14 +55,14 @@ Public Class clsOracleEngine
         ' Likewise, 12 covers " )", "小数桁数", ", " and "全体桁数", stopping just after "(".
         tmpData.Data = "NUMBER(全体桁数, 小数桁数) "
         tmpData.BackCursorNum = 12
-        tmpData.Type = 9
+        tmpData.Type = enumKouhoType.K_TYPE_SYSTEM
         i_slKata.Add(tmpData.Key, tmpData)
 
         tmpData = New clsKouhoData
         tmpData.Key = "timestamp"
         tmpData.Data = "TIMESTAMP "
         tmpData.BackCursorNum = 0
-        tmpData.Type = 9
+        tmpData.Type = enumKouhoType.K_TYPE_SYSTEM
         i_slKata.Add(tmpData.Key, tmpData)
     End Sub
 

@@ -15,7 +15,7 @@ End Class
 Public Class clsSPParam
 
     Public Name As String = ""
-    Public Type As Integer = 1
+    Public Type As Integer = ParameterDirection.Input
     Public DataType As Integer = 9
     Public DataLength As Integer = 1024
 

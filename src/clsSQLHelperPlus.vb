@@ -243,28 +243,28 @@ Public Class clsSQLHelperPlus : Implements IDisposable
             Dim lngkeyindex As Integer = m_Loader.m_ColumnList.IndexOf(strKey)
             Dim clsTypeInfo As clsKouhoData = GetKouhoData(strKey)
             strSQLWhere += clsTypeInfo.Data & " = "
-            ' Types 0 to 2 are quoted with embedded quotes doubled. Type 3 is checked as a
-            ' number and written bare. Type 4 goes through TO_DATE with m_DateType.
+            ' Character types are quoted with embedded quotes doubled. eNum is checked as a
+            ' number and written bare. eDate goes through TO_DATE with m_DateType.
             Select Case clsTypeInfo.DataType
-                Case 0, 1, 2
+                Case clsKouhoData.enumDataType.eNVarChar, clsKouhoData.enumDataType.eVarChar, clsKouhoData.enumDataType.eChar
                     strSQLWhere += "'"
-                Case 3
+                Case clsKouhoData.enumDataType.eNum
                     strSQLWhere += ""
-                Case 4
+                Case clsKouhoData.enumDataType.eDate
                     strSQLWhere += "TO_DATE('"
             End Select
 
-            If clsTypeInfo.DataType = 3 Then
+            If clsTypeInfo.DataType = clsKouhoData.enumDataType.eNum Then
                 strSQLWhere += ToNumericLiteral(i_strCols(lngkeyindex))
             Else
                 strSQLWhere += i_strCols(lngkeyindex).Replace("'", "''")
             End If
             Select Case clsTypeInfo.DataType
-                Case 0, 1, 2
+                Case clsKouhoData.enumDataType.eNVarChar, clsKouhoData.enumDataType.eVarChar, clsKouhoData.enumDataType.eChar
                     strSQLWhere += "'"
-                Case 3
+                Case clsKouhoData.enumDataType.eNum
                     strSQLWhere += ""
-                Case 4
+                Case clsKouhoData.enumDataType.eDate
                     strSQLWhere += "', '" & m_Loader.m_DateType & "')"
             End Select
             strSQLWhere += " "
@@ -347,13 +347,13 @@ Public Class clsSQLHelperPlus : Implements IDisposable
                     sb2.Append("NULL")
                 Else
                     Select Case clsTypeInfo.DataType
-                        Case 0, 1, 2
+                        Case clsKouhoData.enumDataType.eNVarChar, clsKouhoData.enumDataType.eVarChar, clsKouhoData.enumDataType.eChar
                             sb2.Append("'")
                             sb2.Append(strCol.Replace("'", "''"))
                             sb2.Append("'")
-                        Case 3
+                        Case clsKouhoData.enumDataType.eNum
                             sb2.Append(ToNumericLiteral(strCol))
-                        Case 4
+                        Case clsKouhoData.enumDataType.eDate
                             ' SYSDATE, in any letter case, is written unquoted so the database
                             ' supplies the date.
                             If strCol.ToUpper = "SYSDATE" Then

@@ -28,44 +28,44 @@ Public Class clsSQLServerEngine
 		wKouhoData.Key = "text"
 		wKouhoData.Data = "TEXT "
 		wKouhoData.BackCursorNum = 0
-		wKouhoData.Type = 9
+		wKouhoData.Type = enumKouhoType.K_TYPE_SYSTEM
 		i_slKata.Add(wKouhoData.Key, wKouhoData)
 		wKouhoData = New clsKouhoData
 		wKouhoData.Key = "ntext"
 		wKouhoData.Data = "NTEXT "
 		wKouhoData.BackCursorNum = 0
-		wKouhoData.Type = 9
+		wKouhoData.Type = enumKouhoType.K_TYPE_SYSTEM
 		i_slKata.Add(wKouhoData.Key, wKouhoData)
 
 		wKouhoData = New clsKouhoData
 		wKouhoData.Key = "int"
 		wKouhoData.Data = "INT "
 		wKouhoData.BackCursorNum = 0
-		wKouhoData.Type = 9
+		wKouhoData.Type = enumKouhoType.K_TYPE_SYSTEM
 		i_slKata.Add(wKouhoData.Key, wKouhoData)
 		wKouhoData = New clsKouhoData
 		wKouhoData.Key = "decimal"
 		wKouhoData.Data = "DECIMAL "
 		wKouhoData.BackCursorNum = 0
-		wKouhoData.Type = 9
+		wKouhoData.Type = enumKouhoType.K_TYPE_SYSTEM
 		i_slKata.Add(wKouhoData.Key, wKouhoData)
 		wKouhoData = New clsKouhoData
 		wKouhoData.Key = "float"
 		wKouhoData.Data = "FLOAT "
 		wKouhoData.BackCursorNum = 0
-		wKouhoData.Type = 9
+		wKouhoData.Type = enumKouhoType.K_TYPE_SYSTEM
 		i_slKata.Add(wKouhoData.Key, wKouhoData)
 		wKouhoData = New clsKouhoData
 		wKouhoData.Key = "real"
 		wKouhoData.Data = "REAL "
 		wKouhoData.BackCursorNum = 0
-		wKouhoData.Type = 9
+		wKouhoData.Type = enumKouhoType.K_TYPE_SYSTEM
 		i_slKata.Add(wKouhoData.Key, wKouhoData)
 		wKouhoData = New clsKouhoData
 		wKouhoData.Key = "numeric(指定なし)"
 		wKouhoData.Data = "NUMERIC "
 		wKouhoData.BackCursorNum = 0
-		wKouhoData.Type = 9
+		wKouhoData.Type = enumKouhoType.K_TYPE_SYSTEM
 		i_slKata.Add(wKouhoData.Key, wKouhoData)
 		wKouhoData = New clsKouhoData
 		wKouhoData.Key = "numeric(指定あり)"
@@ -73,14 +73,14 @@ Public Class clsSQLServerEngine
 		' Counting 12 characters back from the end of Data lands just after the opening
 		' parenthesis, on the first placeholder.
 		wKouhoData.BackCursorNum = 12
-		wKouhoData.Type = 9
+		wKouhoData.Type = enumKouhoType.K_TYPE_SYSTEM
 		i_slKata.Add(wKouhoData.Key, wKouhoData)
 
 		wKouhoData = New clsKouhoData
 		wKouhoData.Key = "datetime"
 		wKouhoData.Data = "DATETIME "
 		wKouhoData.BackCursorNum = 0
-		wKouhoData.Type = 9
+		wKouhoData.Type = enumKouhoType.K_TYPE_SYSTEM
 		i_slKata.Add(wKouhoData.Key, wKouhoData)
 
 	End Sub
@@ -106,7 +106,7 @@ Public Class clsSQLServerEngine
 		' Three characters back from the end passes "/" and the line break, which leaves the
 		' cursor after "from" for the source table.
 		wKouhoData.BackCursorNum = 3
-		wKouhoData.Type = 8
+		wKouhoData.Type = enumKouhoType.K_TYPE_COMMAND
 		i_slMeirei.Add(wKouhoData.Key, wKouhoData)
 
 		wKouhoData = New clsKouhoData
@@ -115,7 +115,7 @@ Public Class clsSQLServerEngine
 		' Six characters back from the end lands between the two commas, in the empty expression
 		' slot.
 		wKouhoData.BackCursorNum = 6
-		wKouhoData.Type = 8
+		wKouhoData.Type = enumKouhoType.K_TYPE_COMMAND
 		i_slMeirei.Add(wKouhoData.Key, wKouhoData)
 		' Added to both lists so it is also offered in the column context.
 		i_slMeireiColumn.Add(wKouhoData.Key, wKouhoData)
@@ -125,7 +125,7 @@ Public Class clsSQLServerEngine
 		wKouhoData.Data = "SUBSTRING(CONVERT(VARCHAR(15), , 114), 1, 8)"
 		' Thirteen characters back lands in the empty slot inside the inner CONVERT.
 		wKouhoData.BackCursorNum = 13
-		wKouhoData.Type = 8
+		wKouhoData.Type = enumKouhoType.K_TYPE_COMMAND
 		i_slMeirei.Add(wKouhoData.Key, wKouhoData)
 		i_slMeireiColumn.Add(wKouhoData.Key, wKouhoData)
 
@@ -135,7 +135,7 @@ Public Class clsSQLServerEngine
 		' Sixty back out of 81 characters lands in the first CONVERT's empty slot. The second slot
 		' has to be filled separately.
 		wKouhoData.BackCursorNum = 60
-		wKouhoData.Type = 8
+		wKouhoData.Type = enumKouhoType.K_TYPE_COMMAND
 		i_slMeirei.Add(wKouhoData.Key, wKouhoData)
 		i_slMeireiColumn.Add(wKouhoData.Key, wKouhoData)
 
