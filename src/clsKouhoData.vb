@@ -48,10 +48,6 @@ Public Class clsKouhoData
     Public Sub MakeJDataList(ByRef o_aryList As SortedList)
 
         For Each strKey As String In JData.Keys
-            Dim tmpData As New clsKouhoData
-            tmpData.Key = strKey
-            tmpData.Data = JData(strKey)
-
             o_aryList.Add(strKey, strKey)
         Next
 

@@ -113,7 +113,7 @@ Public Class clsNewTitleKanri
             sw = New System.IO.StreamWriter(strFilePath, False, System.Text.Encoding.GetEncoding("shift_jis"))
 
 
-            strSaveData = CStr(i_objTitle.SaveData)
+            strSaveData = i_objTitle.SaveData
             sw.WriteLine(strSaveData)
 
 

@@ -306,9 +306,9 @@ Public Class clsSQLExecute
         Finally
 
             Select Case DBType
-                ' Only Access readers are closed here; for other types the reader is not closed
+                ' Only SQL Server readers are closed here; for other types the reader is not closed
                 ' before the rollback below.
-                Case 2 'Access
+                Case 2 'SQL Server
                     If objDR IsNot Nothing Then
                         objDR.Close()
                     End If
@@ -538,7 +538,7 @@ Public Class clsSQLExecute
         Finally
 
             Select Case DBType
-                Case 2 'Access
+                Case 2 'SQL Server
                     If objDR IsNot Nothing Then
                         objDR.Close()
                     End If

@@ -67,7 +67,7 @@ Public Class clsWindows
             Dim pFInfo As New FLASHWINFO
             ' The API checks cbSize against its own structure, so this must be the marshaled size.
             ' The size differs between 32- and 64-bit processes because hwnd is pointer-sized.
-            pFInfo.cbSize = System.Convert.ToUInt32(Marshal.SizeOf(pFInfo))
+            pFInfo.cbSize = Marshal.SizeOf(pFInfo)
             pFInfo.hwnd = i_wHnd
             pFInfo.dwFlags = FLASHW_ALL Or FLASHW_TIMERNOFG
             ' Five flashes. A dwTimeout of 0 uses the system cursor blink rate.
@@ -83,7 +83,6 @@ Public Class clsWindows
         ''' <returns></returns>
         ''' <remarks></remarks>
         Public Shared Function GetMainWindowHandle(ByVal processName As String) As IntPtr
-            Process.GetCurrentProcess()
             'プロセスごとのループを開始
             For Each p As Process In Process.GetProcessesByName(processName)
                 ' A process with no main window reports zero and is skipped. The first match wins,

@@ -1252,7 +1252,6 @@ Public Class frmMain
         If Not KogamenMode Then
             DBDataKanri.Save("osh.dat")
             If Meisho <> "" Then
-                Dim TitleKanri2 As New clsNewTitleKanri
                 TitleData.Title = Meisho
                 TitleData.User = DBDataKanri.NowDB.UserID
                 TitleData.Password = DBDataKanri.NowDB.Password

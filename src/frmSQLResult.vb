@@ -47,9 +47,6 @@ Public Class frmSQLResult
     Public Sub OnColumn(ByRef i_aryColumn As ArrayList, ByRef i_blCancelFlg As Boolean)
 
 
-        Dim aryColumn As ArrayList
-
-
         ' A re-fetch returns the same columns, so the lists and the condition grid from the first
         ' run are kept, along with the user's conditions.
         If Not Me.RegetFlg Then
@@ -358,19 +355,19 @@ Public Class frmSQLResult
                         ' as text, a null as "".
                         Select Case intLike
                             Case 1
-                                If CStr(ht.Item(column) & "").IndexOf(strLikeJoken) < 0 Then
+                                If (ht.Item(column) & "").IndexOf(strLikeJoken) < 0 Then
                                     blFlg = False
                                     ' The first failing Like condition drops the row without
                                     ' checking the rest.
                                     GoTo LP1
                                 End If
                             Case 2
-                                If CStr(ht.Item(column) & "").IndexOf(strLikeJoken) <> 0 Then
+                                If (ht.Item(column) & "").IndexOf(strLikeJoken) <> 0 Then
                                     blFlg = False
                                     GoTo LP1
                                 End If
                             Case 0, 3
-                                If CStr(ht.Item(column) & "").IndexOf(strLikeJoken) = -1 Then
+                                If (ht.Item(column) & "").IndexOf(strLikeJoken) = -1 Then
                                     blFlg = False
                                     GoTo LP1
                                 End If

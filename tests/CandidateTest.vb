@@ -1,5 +1,5 @@
 ''' <summary>
-''' Candidate lists read from the catalog (jobs 3 and 5) and the failure path of a missing database.
+''' Candidate lists read from the catalog and the failure path of a missing database.
 ''' </summary>
 Public Class CandidateTest
 

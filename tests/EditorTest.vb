@@ -1,7 +1,7 @@
 Imports System.Reflection
 
 ''' <summary>
-''' The editor window's colours (job 13) and find and replace (job 14), on the program's own
+''' The editor window's colours and find and replace, on the program's own
 ''' frmMain, as frmReplace reaches it.
 ''' </summary>
 Public Class EditorTest

@@ -1,5 +1,5 @@
 ''' <summary>
-''' SQL run to the clipboard text and to the grid callbacks (jobs 6 and 7), and column values (job 4).
+''' SQL run to the clipboard text and to the grid callbacks, and column values.
 ''' </summary>
 Public Class ExecuteTest
 

@@ -1,5 +1,5 @@
 ''' <summary>
-''' The data uploader (job 10) in its three modes, and its stop after too many failed rows.
+''' The data uploader in its three modes, and its stop after too many failed rows.
 ''' </summary>
 Public Class LoaderTest
 

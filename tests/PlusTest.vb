@@ -1,5 +1,5 @@
 ''' <summary>
-''' The script window's session (jobs 8 and 9): statements, messages, commit and rollback, blocks
+''' The script window's session: statements, messages, commit and rollback, blocks
 ''' with DBMS_OUTPUT, stored programs, and SQL run through its transaction.
 ''' </summary>
 Public Class PlusTest

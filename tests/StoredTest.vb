@@ -1,5 +1,5 @@
 ''' <summary>
-''' The stored procedure runner (job 11): procedures from the candidate lists, parameters from the
+''' The stored procedure runner: procedures from the candidate lists, parameters from the
 ''' argument catalog, and the call through the script window's session.
 ''' </summary>
 Public Class StoredTest
