@@ -537,19 +537,11 @@ Public Class clsSQLExecute
 
         Finally
 
-            Select Case DBType
-                Case 2 'SQL Server
-                    If objDR IsNot Nothing Then
-                        objDR.Close()
-                    End If
-
-                Case Else
-                    ' The connection stays open for the script window, so its reader is closed
-                    ' here for every type.
-                    If objDR IsNot Nothing Then
-                        objDR.Close()
-                    End If
-            End Select
+            ' The connection stays open for the script window, so its reader is closed here for
+            ' every type.
+            If objDR IsNot Nothing Then
+                objDR.Close()
+            End If
 
             If blCancelFlg Then
                 KouhoKanri.StatusMessage = "キャンセル"
